@@ -1,0 +1,72 @@
+Imports TALMEBEX.Infrastructure.Library
+Imports TALMEBEX.Infrastructure.Library.EntityTranslators
+Imports TALMEBEX.Infrastructure.Interface
+Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
+Imports TALMEBEX.Infrastructure.Interface.Services
+Imports TALMEBEX.VendorManagementController.Interface.BusinessEntities
+
+Namespace EntityTranslators
+    ''' <summary>
+    ''' Carries institutions as two lists, current records and records removed on the client. The
+    ''' service gets deletions apart from inserts and updates.
+    ''' </summary>
+    Public Class InstitutionReadonlyDatasetTranslator
+        Inherits EntityMapperTranslator(Of cInstitutionReadonlyDatasetEntity, Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity)
+
+        Private _sessionId As Guid
+
+        Public Sub New()
+            MyBase.New()
+        End Sub
+        Public Sub New(ByVal sessionId As Guid)
+            MyBase.New()
+            _sessionId = sessionId
+        End Sub
+
+        Public Overridable Property SessionID() As Guid
+            Get
+                Return _sessionId
+            End Get
+            Set(ByVal value As Guid)
+                _sessionId = value
+            End Set
+        End Property
+
+        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cInstitutionReadonlyDatasetEntity) As Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity
+            Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity
+
+            With o
+                .SessionID = Nothing
+                ' DirectCast needs the client list to be a List(Of cInstitutionReadonly). Any
+                ' other list type throws InvalidCastException, and a Nothing list throws
+                ' NullReferenceException at ToArray. Each list is translated as one array through
+                ' the service.
+                .InstitutionReadonlyList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly())(DirectCast(value.cInstitutionReadonlyList, List(Of cInstitutionReadonly)).ToArray)
+                .InstitutionReadonlyDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly())(DirectCast(value.cInstitutionReadonlyDeletedList, List(Of cInstitutionReadonly)).ToArray)
+            End With
+
+            Return o
+
+        End Function
+
+        Protected Overrides Function ServiceToBusiness(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity) As cInstitutionReadonlyDatasetEntity
+            Dim o As New cInstitutionReadonlyDatasetEntity
+
+            With o
+                ' Service messages are copied only on load. Only this dataset translator copies
+                ' them; the peer-group dataset translators do not.
+                .cServiceMessages = New ClientList(Of String)(value.ServiceMessages)
+                ' Both lists are loaded the same way, each translated as a whole array and wrapped
+                ' in a ClientList.
+                Dim cInstitutionReadonlyListArray() As TALMEBEX.VendorManagementController.Interface.BusinessEntities.cInstitutionReadonly = service.Translate(Of TALMEBEX.VendorManagementController.Interface.BusinessEntities.cInstitutionReadonly())(value.InstitutionReadonlyList)
+                .cInstitutionReadonlyList = New ClientList(Of cInstitutionReadonly)(cInstitutionReadonlyListArray)
+                Dim cInstitutionReadonlyDeletedListArray() As TALMEBEX.VendorManagementController.Interface.BusinessEntities.cInstitutionReadonly = service.Translate(Of TALMEBEX.VendorManagementController.Interface.BusinessEntities.cInstitutionReadonly())(value.InstitutionReadonlyDeletedList)
+                .cInstitutionReadonlyDeletedList = New ClientList(Of cInstitutionReadonly)(cInstitutionReadonlyDeletedListArray)
+            End With
+
+            Return o
+
+        End Function
+
+    End Class
+End Namespace

@@ -1,0 +1,83 @@
+Imports Microsoft.VisualBasic
+Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
+Imports TALMEBEX.Infrastructure.Interface.Services
+Imports TALMEBEX.Infrastructure.Library.EntityTranslators
+Imports TALMEBEX.ProcessingStandardsController.Interface.BusinessEntities
+Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
+
+Namespace EntityTranslators
+''' <summary>
+''' Maps the processing-standards data set. The live and deleted standards are kept in separate
+''' lists in both directions.
+''' </summary>
+Public Class ProcessingStandardsDataSetTranslator
+   Inherits EntityMapperTranslator(Of cProcessingStandardsDataSetEntity, ProcessingStandardsDataSetEntity)
+
+#Region "Construction"
+
+   Public Sub New()
+   End Sub
+
+   Public Sub New(ByVal sessionId As Guid)
+
+      MyBase.New()
+      _sessionId = sessionId
+
+   End Sub
+
+#End Region
+
+#Region "Properties"
+
+   Private _sessionId As Guid
+    Public Overridable Property SessionID() As Guid
+        Get
+            Return _sessionId
+        End Get
+        Set(ByVal value As Guid)
+            _sessionId = value
+        End Set
+    End Property
+
+#End Region
+
+#Region "Methods"
+
+   Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, _
+                                                  ByVal value As cProcessingStandardsDataSetEntity) As ProcessingStandardsDataSetEntity
+
+      ' Each client list is cast to List(Of cProcessingStandard) before ToArray. Any other list
+      ' type throws InvalidCastException, and a Nothing list throws NullReferenceException at
+      ' ToArray.
+      Dim dse As ProcessingStandardsDataSetEntity = New ProcessingStandardsDataSetEntity With { _
+                                                                            .SessionID = Nothing, _
+                                                                            .ProcessingStandardList = service.Translate(Of ProcessingStandard())(CType(value.cProcessingStandardList, List(Of cProcessingStandard)).ToArray()), _
+                                                                            .ProcessingStandardDeletedList = service.Translate(Of ProcessingStandard())(CType(value.cProcessingStandardDeletedList, List(Of cProcessingStandard)).ToArray()) _
+                                                                            }
+
+      Return dse
+
+   End Function
+
+   Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, _
+                                                  ByVal value As ProcessingStandardsDataSetEntity) As cProcessingStandardsDataSetEntity
+
+      ' Service messages are wrapped in a ClientList for the client.
+      Dim dse As cProcessingStandardsDataSetEntity = New cProcessingStandardsDataSetEntity With {.cServiceMessages = New ClientList(Of String)(value.ServiceMessages)}
+
+      Dim cProcessingStandardList As cProcessingStandard() = service.Translate(Of cProcessingStandard())(value.ProcessingStandardList)
+      dse.cProcessingStandardList = New ClientList(Of cProcessingStandard)(cProcessingStandardList)
+
+      ' The deleted standards are translated on their own, so they stay apart from the live list
+      ' on the client side as well.
+      Dim cProcessingStandardDeletedList As cProcessingStandard() = service.Translate(Of cProcessingStandard())(value.ProcessingStandardDeletedList)
+      dse.cProcessingStandardDeletedList = New ClientList(Of cProcessingStandard)(cProcessingStandardDeletedList)
+
+      Return dse
+
+   End Function
+
+#End Region
+
+End Class
+End Namespace

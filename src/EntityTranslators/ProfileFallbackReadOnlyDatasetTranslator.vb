@@ -1,0 +1,82 @@
+Imports Microsoft.VisualBasic
+Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
+Imports TALMEBEX.Infrastructure.Interface.Services
+Imports TALMEBEX.Infrastructure.Library.EntityTranslators
+Imports TALMEBEX.ProfileFallbackController.Interface.BusinessEntities
+Imports TALMEBEX.Services.FoodManagement.BusinessObjects
+
+Namespace EntityTranslators
+''' <summary>
+''' Maps the read-only profile fallback data set. The live and deleted lists stay separate in both
+''' directions.
+''' </summary>
+Public Class ProfileFallbackReadOnlyDatasetTranslator
+   Inherits EntityMapperTranslator(Of cProfileFallbackReadOnlyDatasetEntity, ProfileFallbackReadOnlyDatasetEntity)
+
+#Region "Construction"
+
+   Public Sub New()
+   End Sub
+
+   Public Sub New(ByVal sessionId As Guid)
+
+      MyBase.New()
+      _sessionId = sessionId
+
+   End Sub
+
+#End Region
+
+#Region "Properties"
+
+   Private _sessionId As Guid
+    Public Overridable Property SessionID() As Guid
+        Get
+            Return _sessionId
+        End Get
+        Set(ByVal value As Guid)
+            _sessionId = value
+        End Set
+    End Property
+
+#End Region
+
+#Region "Methods"
+
+   Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, _
+                                                  ByVal value As cProfileFallbackReadOnlyDatasetEntity) As ProfileFallbackReadOnlyDatasetEntity
+
+      ' Both client lists must be List(Of cProfileFallbackReadOnly), otherwise CType throws
+      ' InvalidCastException. A Nothing list throws NullReferenceException at ToArray.
+      Dim dse As ProfileFallbackReadOnlyDatasetEntity = New ProfileFallbackReadOnlyDatasetEntity With { _
+                                                                            .SessionID = Nothing, _
+                                                                            .ProfileFallbackReadOnlyList = service.Translate(Of ProfileFallbackReadOnly())(CType(value.cProfileFallbackReadOnlyList, List(Of cProfileFallbackReadOnly)).ToArray()), _
+                                                                            .ProfileFallbackReadOnlyDeletedList = service.Translate(Of ProfileFallbackReadOnly())(CType(value.cProfileFallbackReadOnlyDeletedList, List(Of cProfileFallbackReadOnly)).ToArray()) _
+                                                                            }
+
+      Return dse
+
+   End Function
+
+   Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, _
+                                                  ByVal value As ProfileFallbackReadOnlyDatasetEntity) As cProfileFallbackReadOnlyDatasetEntity
+
+      ' Service messages are wrapped in a ClientList for the client.
+      Dim dse As cProfileFallbackReadOnlyDatasetEntity = New cProfileFallbackReadOnlyDatasetEntity With {.cServiceMessages = New ClientList(Of String)(value.ServiceMessages)}
+
+      Dim cProfileFallbackReadOnlyList As cProfileFallbackReadOnly() = service.Translate(Of cProfileFallbackReadOnly())(value.ProfileFallbackReadOnlyList)
+      dse.cProfileFallbackReadOnlyList = New ClientList(Of cProfileFallbackReadOnly)(cProfileFallbackReadOnlyList)
+
+      ' The deleted entries are translated on their own, so the client keeps them apart from the
+      ' live list.
+      Dim cProfileFallbackReadOnlyDeletedList As cProfileFallbackReadOnly() = service.Translate(Of cProfileFallbackReadOnly())(value.ProfileFallbackReadOnlyDeletedList)
+      dse.cProfileFallbackReadOnlyDeletedList = New ClientList(Of cProfileFallbackReadOnly)(cProfileFallbackReadOnlyDeletedList)
+
+      Return dse
+
+   End Function
+
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,97 @@
+Imports TALMEBEX.CacheConfigController.EntityTranslators
+Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
+Imports TALMEBEX.Infrastructure.Interface.Services
+Imports TALMEBEX.Infrastructure.Library.BaseViewControllers
+Imports TALMEBEX.Infrastructure.Library.EntityTranslators
+Imports TALMEBEX.OperationController.Interface.BusinessEntities
+Imports TALMEBEX.Services.Base.BusinessObjects
+Imports TALMEBEX.Services.Base
+Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
+Imports Microsoft.VisualBasic
+Namespace EntityTranslators
+
+
+    ''' <summary>
+    ''' Translation class for Business entity type cStaffSetupDatasetEntity to Service Type StaffSetupDatasetEntity
+    ''' </summary>
+    Public Class StaffSetupDatasetTranslator
+        Inherits EntityMapperTranslator(Of cStaffSetupDatasetEntity, StaffSetupDatasetEntity) 'Should be same as Client Class
+
+        Private _sessionId As System.Guid
+#Region "Constructors"
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal sessionId As System.Guid)
+            _sessionId = sessionId
+        End Sub
+#End Region
+
+#Region "Properties"
+
+        Public Overridable Property SessionID() As System.Guid
+            Get
+                Return _sessionId
+            End Get
+            Set(ByVal value As System.Guid)
+                _sessionId = value
+            End Set
+        End Property
+
+#End Region
+
+        ''' <summary>
+        ''' Translates the competency type list and the time study activity type list, each with its
+        ''' deleted list, through the service's registered translators. The four lists do not depend
+        ''' on each other, so their order does not matter.
+        ''' </summary>
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As cStaffSetupDatasetEntity) As StaffSetupDatasetEntity
+
+
+            Dim returnValue As New StaffSetupDatasetEntity
+            returnValue.SessionID = CType(Nothing, System.Guid) 'value.empty this might require more logic if defaults are not set from client
+            ' Every client list must be set, because ToArray on a Nothing list throws
+            ' NullReferenceException.
+            returnValue.CompetencyTypeList = service.Translate(Of CompetencyType())(CType(value.cCompetencyTypeList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cCompetencyType)).ToArray()) 'Translations by ------ Translator
+            returnValue.CompetencyTypeDeletedList = service.Translate(Of CompetencyType())(CType(value.cCompetencyTypeDeletedList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cCompetencyType)).ToArray()) 'Translations by ------ Translator
+            returnValue.TimeStudyActivityTypeList = service.Translate(Of TimeStudyActivityType())(CType(value.cTimeStudyActivityTypeList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cTimeStudyActivityType)).ToArray()) 'Translations by ------ Translator
+            returnValue.TimeStudyActivityTypeDeletedList = service.Translate(Of TimeStudyActivityType())(CType(value.cTimeStudyActivityTypeDeletedList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cTimeStudyActivityType)).ToArray()) 'Translations by ------ Translator
+
+            Return returnValue
+        End Function
+
+        ''' <summary>
+        ''' Rebuilds the four client lists from the service arrays. This dataset brings no service
+        ''' messages and no session id back to the client.
+        ''' </summary>
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As StaffSetupDatasetEntity) As cStaffSetupDatasetEntity
+
+            Dim returnValue As New cStaffSetupDatasetEntity
+
+            ' Each element is translated by whichever translator the service holds for
+            ' cCompetencyType.
+            Dim parms1 As CompetencyType() = value.CompetencyTypeList
+            Dim result1 As cCompetencyType() = service.Translate(Of cCompetencyType())(parms1)
+            returnValue.cCompetencyTypeList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cCompetencyType)(result1)
+
+            Dim parms2 As CompetencyType() = value.CompetencyTypeDeletedList
+            Dim result2 As cCompetencyType() = service.Translate(Of cCompetencyType())(parms2)
+            returnValue.cCompetencyTypeDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cCompetencyType)(result2)
+
+            ' Each element is translated by whichever translator the service holds for
+            ' cTimeStudyActivityType.
+            Dim parms3 As TimeStudyActivityType() = value.TimeStudyActivityTypeList
+            Dim result3 As cTimeStudyActivityType() = service.Translate(Of cTimeStudyActivityType())(parms3)
+            returnValue.cTimeStudyActivityTypeList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyActivityType)(result3)
+
+            ' Deleted rows are rebuilt into their own list so they stay apart from the current
+            ' rows.
+            Dim parms4 As TimeStudyActivityType() = value.TimeStudyActivityTypeDeletedList
+            Dim result4 As cTimeStudyActivityType() = service.Translate(Of cTimeStudyActivityType())(parms4)
+            returnValue.cTimeStudyActivityTypeDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyActivityType)(result4)
+
+            Return returnValue
+        End Function
+
+    End Class
+End Namespace
