@@ -10,7 +10,7 @@ Namespace EntityTranslators
     ''' nine data fields, so a new field needs a line in each method plus its OriginalValues entry.
     ''' </summary>
     Public Class ClaimErrorCodeReadonlyTranslator
-        Inherits EntityMapperTranslator(Of cClaimErrorCodeReadonly, Services.SystemAdministration.BusinessObjects.ClaimErrorCodeReadonly)
+        Inherits EntityMapperTranslator(Of cClaimErrorCodeReadonly, TALMEBEX.Services.SystemAdministration.BusinessObjects.ClaimErrorCodeReadonly)
 
         Private _stfpId As Guid
 
@@ -31,7 +31,7 @@ Namespace EntityTranslators
             End Set
         End Property
 
-        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cClaimErrorCodeReadonly) As Services.SystemAdministration.BusinessObjects.ClaimErrorCodeReadonly
+        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cClaimErrorCodeReadonly) As TALMEBEX.Services.SystemAdministration.BusinessObjects.ClaimErrorCodeReadonly
             Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.ClaimErrorCodeReadonly
 
             With o

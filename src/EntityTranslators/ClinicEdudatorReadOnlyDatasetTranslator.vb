@@ -40,11 +40,11 @@ Namespace EntityTranslators
         ''' as Nothing, whatever this translator's SessionID holds.
         ''' </summary>
         Protected Overrides Function BusinessToService(service As IEntityTranslatorService,
-                                                       value As cClinicEdudatorReadOnlyDatasetEntity) As Services.SystemAdministration.BusinessObjects.ClinicEdudatorReadOnlyDatasetEntity
+                                                       value As cClinicEdudatorReadOnlyDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicEdudatorReadOnlyDatasetEntity
             Return New TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicEdudatorReadOnlyDatasetEntity With {
                     .SessionID = Nothing,
-                    .ClinicEducatorReadOnlyList = service.Translate(Of Services.SystemAdministration.BusinessObjects.ClinicEducatorReadOnly())(value.cClinicEducatorReadOnlyList.ToArray()),
-                    .ClinicEducatorReadOnlyDeletedList = service.Translate(Of Services.SystemAdministration.BusinessObjects.ClinicEducatorReadOnly())(value.cClinicEducatorReadOnlyDeletedList.ToArray())
+                    .ClinicEducatorReadOnlyList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicEducatorReadOnly())(value.cClinicEducatorReadOnlyList.ToArray()),
+                    .ClinicEducatorReadOnlyDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicEducatorReadOnly())(value.cClinicEducatorReadOnlyDeletedList.ToArray())
                }
         End Function
 
@@ -53,7 +53,7 @@ Namespace EntityTranslators
         ''' ClientList.
         ''' </summary>
         Protected Overrides Function ServiceToBusiness(service As IEntityTranslatorService,
-                                                       value As Services.SystemAdministration.BusinessObjects.ClinicEdudatorReadOnlyDatasetEntity) As cClinicEdudatorReadOnlyDatasetEntity
+                                                       value As TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicEdudatorReadOnlyDatasetEntity) As cClinicEdudatorReadOnlyDatasetEntity
             Dim rtnedDtst As New cClinicEdudatorReadOnlyDatasetEntity
 
             Dim returnedList = service.Translate(Of cClinicEducatorReadOnly())(value.ClinicEducatorReadOnlyList)

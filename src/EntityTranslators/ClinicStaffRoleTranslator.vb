@@ -7,7 +7,7 @@ Namespace EntityTranslators
     Public Class ClinicStaffRoleTranslator
         Inherits TALMEBEX.Infrastructure.Library.EntityTranslators.EntityMapperTranslator(Of _
             TALMEBEX.UserController.Interface.BusinessEntities.cClinicStaffRole, _
-            Services.SystemAdministration.BusinessObjects.ClinicStaffRole)
+            TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicStaffRole)
 
 #Region "Constructors"
 
@@ -37,8 +37,8 @@ Namespace EntityTranslators
 
 #Region "Methods"
 
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UserController.Interface.BusinessEntities.cClinicStaffRole) As Services.SystemAdministration.BusinessObjects.ClinicStaffRole
-            Dim clinicStaffRole As New Services.SystemAdministration.BusinessObjects.ClinicStaffRole()
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UserController.Interface.BusinessEntities.cClinicStaffRole) As TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicStaffRole
+            Dim clinicStaffRole As New TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicStaffRole()
 
             clinicStaffRole.isNew = value.isNew
             clinicStaffRole.isChanged = value.isChanged
@@ -85,7 +85,7 @@ Namespace EntityTranslators
         ''' Builds a client role, records each stored field in OriginalValues, and derives
         ''' display-only local dates that are not tracked.
         ''' </summary>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.SystemAdministration.BusinessObjects.ClinicStaffRole) As UserController.Interface.BusinessEntities.cClinicStaffRole
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicStaffRole) As UserController.Interface.BusinessEntities.cClinicStaffRole
             Dim clinicStaffRole As New UserController.Interface.BusinessEntities.cClinicStaffRole
 
             clinicStaffRole.OriginalValues.Clear()

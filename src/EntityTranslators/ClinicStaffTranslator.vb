@@ -8,7 +8,7 @@ Namespace EntityTranslators
     Public Class ClinicStaffTranslator
         Inherits TALMEBEX.Infrastructure.Library.EntityTranslators.EntityMapperTranslator(Of _
             TALMEBEX.UserController.Interface.BusinessEntities.cClinicStaff, _
-            Services.SystemAdministration.BusinessObjects.ClinicStaff)
+            TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicStaff)
 
 #Region "Constructors"
 
@@ -43,8 +43,8 @@ Namespace EntityTranslators
         ''' Copies the identity fields and the isNew and isChanged flags. The nested role lists go
         ''' through service.Translate one role at a time.
         ''' </summary>
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UserController.Interface.BusinessEntities.cClinicStaff) As Services.SystemAdministration.BusinessObjects.ClinicStaff
-            Dim clinicStaff As New Services.SystemAdministration.BusinessObjects.ClinicStaff()
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UserController.Interface.BusinessEntities.cClinicStaff) As TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicStaff
+            Dim clinicStaff As New TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicStaff()
 
             clinicStaff.isNew = value.isNew
             clinicStaff.isChanged = value.isChanged
@@ -59,8 +59,8 @@ Namespace EntityTranslators
 
             ' Kept and deleted roles are sent as separate arrays; each role carries its own isNew
             ' and isChanged flags.
-            clinicStaff.ClinicStaffRoleList = service.Translate(Of Services.SystemAdministration.BusinessObjects.ClinicStaffRole())(value.cClinicStaffRoleList.ToArray())
-            clinicStaff.ClinicStaffRoleDeletedList = service.Translate(Of Services.SystemAdministration.BusinessObjects.ClinicStaffRole())(value.cClinicStaffRoleDeletedList.ToArray())
+            clinicStaff.ClinicStaffRoleList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicStaffRole())(value.cClinicStaffRoleList.ToArray())
+            clinicStaff.ClinicStaffRoleDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicStaffRole())(value.cClinicStaffRoleDeletedList.ToArray())
 
             Return clinicStaff
         End Function
@@ -69,7 +69,7 @@ Namespace EntityTranslators
         ''' Builds a client staff record, records its scalar fields in OriginalValues, and wraps the
         ''' translated role lists in ClientList. The roles are not added to OriginalValues.
         ''' </summary>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.SystemAdministration.BusinessObjects.ClinicStaff) As UserController.Interface.BusinessEntities.cClinicStaff
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.ClinicStaff) As UserController.Interface.BusinessEntities.cClinicStaff
             Dim clinicStaff As New UserController.Interface.BusinessEntities.cClinicStaff
 
             clinicStaff.OriginalValues.Clear()

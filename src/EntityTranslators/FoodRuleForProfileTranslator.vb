@@ -15,7 +15,7 @@ Namespace EntityTranslators
     ''' Translator to convert FoodRuleForProfile between Service BO and Business BO 
     ''' </summary>
     Public Class FoodRuleForProfileTranslator
-        Inherits EntityMapperTranslator(Of cFoodRuleForProfile, Services.FoodManagement.BusinessObjects.FoodRuleForProfile)
+        Inherits EntityMapperTranslator(Of cFoodRuleForProfile, TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleForProfile)
 
         ''' <summary>
         ''' Set only by the two-argument constructor or by StfpID; the parameterless constructor
@@ -55,11 +55,11 @@ Namespace EntityTranslators
         ''' translates business logic entity to service business object
         ''' </summary>
         ''' <param name="value">Calling business logic entity (cFoodRuleForProfile) instance</param>
-        ''' <returns>BO Instance from setting the "To" properties (Services.FoodManagement.BusinessObjects.FoodRuleForProfile)</returns>
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.FoodRuleController.Interface.BusinessEntities.cFoodRuleForProfile) As Services.FoodManagement.BusinessObjects.FoodRuleForProfile
+        ''' <returns>BO Instance from setting the "To" properties (TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleForProfile)</returns>
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.FoodRuleController.Interface.BusinessEntities.cFoodRuleForProfile) As TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleForProfile
 
             'to instantiate an instance of the BO that we are going to send back to the client
-            Dim to_FoodRuleForProfile As New Services.FoodManagement.BusinessObjects.FoodRuleForProfile
+            Dim to_FoodRuleForProfile As New TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleForProfile
 
             to_FoodRuleForProfile.isNew = value.isNew
             to_FoodRuleForProfile.isChanged = value.isChanged
@@ -101,7 +101,7 @@ Namespace EntityTranslators
         ''' </summary>
         ''' <param name="value">calling BO instance (entity for sending data from back to business)</param>
         ''' <returns>business logic entity instance</returns>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.FoodManagement.BusinessObjects.FoodRuleForProfile) As FoodRuleController.Interface.BusinessEntities.cFoodRuleForProfile
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleForProfile) As FoodRuleController.Interface.BusinessEntities.cFoodRuleForProfile
 
             ' New entity, so OriginalValues starts empty apart from what this method adds.
             Dim to_cFoodRuleForProfile As New TALMEBEX.FoodRuleController.Interface.BusinessEntities.cFoodRuleForProfile

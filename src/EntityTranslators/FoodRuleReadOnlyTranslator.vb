@@ -15,7 +15,7 @@ Namespace EntityTranslators
     ''' Translator to convert FoodRuleReadOnly between Service BO and Business BO 
     ''' </summary>
     Public Class FoodRuleReadOnlyTranslator
-        Inherits EntityMapperTranslator(Of cFoodRuleReadOnly, Services.FoodManagement.BusinessObjects.FoodRuleReadOnly)
+        Inherits EntityMapperTranslator(Of cFoodRuleReadOnly, TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleReadOnly)
 
         ''' <summary>
         ''' Set only by the two-argument constructor or by StfpID.
@@ -50,11 +50,11 @@ Namespace EntityTranslators
         ''' translates business logic entity to service business object
         ''' </summary>
         ''' <param name="value">Calling business logic entity (cFoodRuleReadOnly) instance</param>
-        ''' <returns>BO Instance from setting the "To" properties (Services.FoodManagement.BusinessObjects.FoodRuleReadOnly)</returns>
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.FoodRuleController.Interface.BusinessEntities.cFoodRuleReadOnly) As Services.FoodManagement.BusinessObjects.FoodRuleReadOnly
+        ''' <returns>BO Instance from setting the "To" properties (TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleReadOnly)</returns>
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.FoodRuleController.Interface.BusinessEntities.cFoodRuleReadOnly) As TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleReadOnly
 
             'to instantiate an instance of the BO that we are going to send back to the client
-            Dim to_FoodRuleReadOnly As New Services.FoodManagement.BusinessObjects.FoodRuleReadOnly
+            Dim to_FoodRuleReadOnly As New TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleReadOnly
 
             ' The change flags are copied as is and are not recomputed from OriginalValues.
             to_FoodRuleReadOnly.isNew = value.isNew
@@ -93,7 +93,7 @@ Namespace EntityTranslators
         ''' </summary>
         ''' <param name="value">calling BO instance (entity for sending data from back to business)</param>
         ''' <returns>business logic entity instance</returns>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.FoodManagement.BusinessObjects.FoodRuleReadOnly) As FoodRuleController.Interface.BusinessEntities.cFoodRuleReadOnly
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleReadOnly) As FoodRuleController.Interface.BusinessEntities.cFoodRuleReadOnly
 
             ' New entity, so OriginalValues holds only what this method adds.
             Dim to_cFoodRuleReadOnly As New TALMEBEX.FoodRuleController.Interface.BusinessEntities.cFoodRuleReadOnly

@@ -13,7 +13,7 @@ Namespace EntityTranslators
     ''' Translator to convert FoodRulesReadOnlyDatasetEntity between Service BO and Business BO
     ''' </summary>
     Public Class FoodRulesReadOnlyDatasetTranslator
-        Inherits EntityMapperTranslator(Of cFoodRulesReadOnlyDatasetEntity, Services.FoodManagement.BusinessObjects.FoodRulesReadOnlyDatasetEntity)
+        Inherits EntityMapperTranslator(Of cFoodRulesReadOnlyDatasetEntity, TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRulesReadOnlyDatasetEntity)
 
         ''' <summary>
         ''' Set only by the one-argument constructor or by SessionID.
@@ -47,13 +47,13 @@ Namespace EntityTranslators
         ''' translates business logic entity to service business object
         ''' </summary>
         ''' <param name="value">Calling business logic entity (cFoodRulesReadOnlyDatasetEntity) instance</param>
-        ''' <returns>BO Instance from setting the "To" properties (Services.FoodManagement.BusinessObjects.FoodRulesReadOnlyDatasetEntity)</returns>
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.FoodRuleController.Interface.BusinessEntities.cFoodRulesReadOnlyDatasetEntity) As Services.FoodManagement.BusinessObjects.FoodRulesReadOnlyDatasetEntity
+        ''' <returns>BO Instance from setting the "To" properties (TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRulesReadOnlyDatasetEntity)</returns>
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.FoodRuleController.Interface.BusinessEntities.cFoodRulesReadOnlyDatasetEntity) As TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRulesReadOnlyDatasetEntity
 
             ' Every list on the entity must be non-null, because ToArray is called on each one.
             ' The outgoing SessionID is always Nothing, whatever this translator's SessionID
             ' holds. Service messages are not sent back.
-            Return New Services.FoodManagement.BusinessObjects.FoodRulesReadOnlyDatasetEntity With _
+            Return New TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRulesReadOnlyDatasetEntity With _
             {
                 .SessionID = Nothing,
                 .MRxReadOnlyList = service.Translate(Of TALMEBEX.Services.FoodManagement.BusinessObjects.MRxReadOnly())(value.cMRxReadOnlyList.ToArray()),
@@ -80,7 +80,7 @@ Namespace EntityTranslators
         ''' </summary>
         ''' <param name="value">calling BO instance (entity for sending data from back to business) (FoodRulesReadOnlyDatasetEntity)</param>
         ''' <returns>business logic entity instance</returns>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.FoodManagement.BusinessObjects.FoodRulesReadOnlyDatasetEntity) As TALMEBEX.FoodRuleController.Interface.BusinessEntities.cFoodRulesReadOnlyDatasetEntity
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRulesReadOnlyDatasetEntity) As TALMEBEX.FoodRuleController.Interface.BusinessEntities.cFoodRulesReadOnlyDatasetEntity
 
             'To create business entity
             Dim to_cFoodRulesReadOnlyDatasetEntity As New TALMEBEX.FoodRuleController.Interface.BusinessEntities.cFoodRulesReadOnlyDatasetEntity

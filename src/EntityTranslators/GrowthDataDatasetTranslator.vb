@@ -29,7 +29,7 @@ Namespace EntityTranslators
             End Set
         End Property
 
-        Protected Overrides Function BusinessToService(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As SysCBO.cGrowthDataDatasetEntity) As Services.SystemAdministration.BusinessObjects.GrowthDataDatasetEntity
+        Protected Overrides Function BusinessToService(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As SysCBO.cGrowthDataDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.GrowthDataDatasetEntity
 
             Dim result As New SysBO.GrowthDataDatasetEntity
 
@@ -50,7 +50,7 @@ Namespace EntityTranslators
 
         End Function
 
-        Protected Overrides Function ServiceToBusiness(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As Services.SystemAdministration.BusinessObjects.GrowthDataDatasetEntity) As SysCBO.cGrowthDataDatasetEntity
+        Protected Overrides Function ServiceToBusiness(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.GrowthDataDatasetEntity) As SysCBO.cGrowthDataDatasetEntity
 
             Dim returnValue As New SysCBO.cGrowthDataDatasetEntity
 

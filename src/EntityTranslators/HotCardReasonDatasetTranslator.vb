@@ -29,7 +29,7 @@ Namespace EntityTranslators
             End Set
         End Property
 
-        Protected Overrides Function BusinessToService(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As SysCBO.cHotCardReasonDatasetEntity) As Services.SystemAdministration.BusinessObjects.HotCardReasonDatasetEntity
+        Protected Overrides Function BusinessToService(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As SysCBO.cHotCardReasonDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.HotCardReasonDatasetEntity
 
             Dim result As New SysBO.HotCardReasonDatasetEntity
 
@@ -50,7 +50,7 @@ Namespace EntityTranslators
 
         End Function
 
-        Protected Overrides Function ServiceToBusiness(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As Services.SystemAdministration.BusinessObjects.HotCardReasonDatasetEntity) As SysCBO.cHotCardReasonDatasetEntity
+        Protected Overrides Function ServiceToBusiness(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.HotCardReasonDatasetEntity) As SysCBO.cHotCardReasonDatasetEntity
 
             Dim returnValue As New SysCBO.cHotCardReasonDatasetEntity
 

@@ -31,7 +31,7 @@ Namespace EntityTranslators
             End Set
         End Property
 
-        Protected Overrides Function BusinessToService(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As SysCbo_Interface.BusinessEntities.cIncomeGuidelinesReadOnlyDatasetEntity) As Services.SystemAdministration.BusinessObjects.IncomeGuidelinesReadOnlyDatasetEntity
+        Protected Overrides Function BusinessToService(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As SysCbo_Interface.BusinessEntities.cIncomeGuidelinesReadOnlyDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.IncomeGuidelinesReadOnlyDatasetEntity
 
             Dim result As New SysBO.IncomeGuidelinesReadOnlyDatasetEntity
 
@@ -53,7 +53,7 @@ Namespace EntityTranslators
 
         End Function
 
-        Protected Overrides Function ServiceToBusiness(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As Services.SystemAdministration.BusinessObjects.IncomeGuidelinesReadOnlyDatasetEntity) As SysCbo_Interface.BusinessEntities.cIncomeGuidelinesReadOnlyDatasetEntity
+        Protected Overrides Function ServiceToBusiness(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.IncomeGuidelinesReadOnlyDatasetEntity) As SysCbo_Interface.BusinessEntities.cIncomeGuidelinesReadOnlyDatasetEntity
 
             Dim returnValue As New SysCBO.cIncomeGuidelinesReadOnlyDatasetEntity
 

@@ -11,7 +11,7 @@ Namespace EntityTranslators
     ''' service gets deletions apart from inserts and updates.
     ''' </summary>
     Public Class InstitutionReadonlyDatasetTranslator
-        Inherits EntityMapperTranslator(Of cInstitutionReadonlyDatasetEntity, Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity)
+        Inherits EntityMapperTranslator(Of cInstitutionReadonlyDatasetEntity, TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity)
 
         Private _sessionId As Guid
 
@@ -32,7 +32,7 @@ Namespace EntityTranslators
             End Set
         End Property
 
-        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cInstitutionReadonlyDatasetEntity) As Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity
+        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cInstitutionReadonlyDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity
             Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity
 
             With o

@@ -10,7 +10,7 @@ Namespace EntityTranslators
     ''' directions.
     ''' </summary>
     Public Class InstitutionReadonlyTranslator
-        Inherits EntityMapperTranslator(Of cInstitutionReadonly, Services.SystemAdministration.BusinessObjects.InstitutionReadonly)
+        Inherits EntityMapperTranslator(Of cInstitutionReadonly, TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly)
 
         Private _stfpId As Guid
 
@@ -31,7 +31,7 @@ Namespace EntityTranslators
             End Set
         End Property
 
-        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cInstitutionReadonly) As Services.SystemAdministration.BusinessObjects.InstitutionReadonly
+        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cInstitutionReadonly) As TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly
             Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly
 
             With o

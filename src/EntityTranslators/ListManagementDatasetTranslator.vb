@@ -10,7 +10,7 @@ Namespace EntityTranslators
     ''' only, service messages.
     ''' </summary>
     Public Class ListManagementDatasetTranslator
-        Inherits EntityMapperTranslator(Of cListManagementDatasetEntity, Services.SystemAdministration.BusinessObjects.ListManagementDatasetEntity)
+        Inherits EntityMapperTranslator(Of cListManagementDatasetEntity, TALMEBEX.Services.SystemAdministration.BusinessObjects.ListManagementDatasetEntity)
 
         Public Sub New()
             MyBase.New()
@@ -27,16 +27,16 @@ Namespace EntityTranslators
         ''' SessionID is always sent as Nothing. Service messages are not sent back to the service.
         ''' </summary>
         Protected Overrides Function BusinessToService(service As IEntityTranslatorService,
-                                                       value As cListManagementDatasetEntity) As Services.SystemAdministration.BusinessObjects.ListManagementDatasetEntity
-            Return New Services.SystemAdministration.BusinessObjects.ListManagementDatasetEntity With {
+                                                       value As cListManagementDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.ListManagementDatasetEntity
+            Return New TALMEBEX.Services.SystemAdministration.BusinessObjects.ListManagementDatasetEntity With {
                 .SessionID = Nothing,
-                .CodeTypeList = service.Translate(Of Services.SystemAdministration.BusinessObjects.CodeType())(value.cCodeTypeList.ToArray()),
-                .CodeTypeDeletedList = service.Translate(Of Services.SystemAdministration.BusinessObjects.CodeType())(value.cCodeTypeDeletedList.ToArray())
+                .CodeTypeList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.CodeType())(value.cCodeTypeList.ToArray()),
+                .CodeTypeDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.CodeType())(value.cCodeTypeDeletedList.ToArray())
             }
         End Function
 
         Protected Overrides Function ServiceToBusiness(service As IEntityTranslatorService,
-                                                       value As Services.SystemAdministration.BusinessObjects.ListManagementDatasetEntity) As cListManagementDatasetEntity
+                                                       value As TALMEBEX.Services.SystemAdministration.BusinessObjects.ListManagementDatasetEntity) As cListManagementDatasetEntity
             ' ServiceMessages are carried only from the service to the client, wrapped in a
             ' ClientList of String.
             Dim rtnedDtst As New cListManagementDatasetEntity With {

@@ -12,7 +12,7 @@ Namespace EntityTranslators
     ''' MRxReadOnly, along with its child MRxPPReadOnly rows and the rows marked as deleted.
     ''' </summary>
     Public Class MRxReadOnlyTranslator
-        Inherits EntityMapperTranslator(Of cMRxReadOnly, Services.FoodManagement.BusinessObjects.MRxReadOnly)
+        Inherits EntityMapperTranslator(Of cMRxReadOnly, TALMEBEX.Services.FoodManagement.BusinessObjects.MRxReadOnly)
 
 #Region " Properties "
 
@@ -54,8 +54,8 @@ Namespace EntityTranslators
         ''' direction; ServiceToBusiness never sets them, so a loaded object keeps whatever
         ''' cMRxReadOnly starts with.
         ''' </summary>
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As cMRxReadOnly) As Services.FoodManagement.BusinessObjects.MRxReadOnly
-            Dim svcObj As New Services.FoodManagement.BusinessObjects.MRxReadOnly()
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As cMRxReadOnly) As TALMEBEX.Services.FoodManagement.BusinessObjects.MRxReadOnly
+            Dim svcObj As New TALMEBEX.Services.FoodManagement.BusinessObjects.MRxReadOnly()
 
             With svcObj
                 .isNew = value.isNew
@@ -86,8 +86,8 @@ Namespace EntityTranslators
                 End If
                 ' Both the current rows and the deleted rows are sent. The ClientLists are copied
                 ' to arrays because Translate is called with array types.
-                .MRxPPReadOnlyList = service.Translate(Of Services.FoodManagement.BusinessObjects.MRxPPReadOnly())(value.cMRxPPReadOnlyList.ToArray())
-                .MRxPPReadOnlyDeletedList = service.Translate(Of Services.FoodManagement.BusinessObjects.MRxPPReadOnly())(value.cMRxPPReadOnlyDeletedList.ToArray())
+                .MRxPPReadOnlyList = service.Translate(Of TALMEBEX.Services.FoodManagement.BusinessObjects.MRxPPReadOnly())(value.cMRxPPReadOnlyList.ToArray())
+                .MRxPPReadOnlyDeletedList = service.Translate(Of TALMEBEX.Services.FoodManagement.BusinessObjects.MRxPPReadOnly())(value.cMRxPPReadOnlyDeletedList.ToArray())
             End With
 
             Return svcObj
@@ -98,7 +98,7 @@ Namespace EntityTranslators
         ''' Builds the client object from a service object. Each loaded value is recorded in
         ''' OriginalValues as the baseline for tracking edits.
         ''' </summary>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.FoodManagement.BusinessObjects.MRxReadOnly) As cMRxReadOnly
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.FoodManagement.BusinessObjects.MRxReadOnly) As cMRxReadOnly
             Dim clsObj As New cMRxReadOnly()
 
             With clsObj

@@ -12,7 +12,7 @@ Namespace EntityTranslators
     ''' food rules, models and food changes each travel as a current list and a deleted list.
     ''' </summary>
     Public Class PProfileReadOnlyTranslator
-        Inherits EntityMapperTranslator(Of cPProfileReadOnly, Services.FoodManagement.BusinessObjects.PProfileReadOnly)
+        Inherits EntityMapperTranslator(Of cPProfileReadOnly, TALMEBEX.Services.FoodManagement.BusinessObjects.PProfileReadOnly)
 
 #Region " Properties "
 
@@ -54,8 +54,8 @@ Namespace EntityTranslators
         ''' direction; ServiceToBusiness never sets them, so a loaded object keeps whatever
         ''' cPProfileReadOnly starts with.
         ''' </summary>
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As cPProfileReadOnly) As Services.FoodManagement.BusinessObjects.PProfileReadOnly
-            Dim svcObj As New Services.FoodManagement.BusinessObjects.PProfileReadOnly()
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As cPProfileReadOnly) As TALMEBEX.Services.FoodManagement.BusinessObjects.PProfileReadOnly
+            Dim svcObj As New TALMEBEX.Services.FoodManagement.BusinessObjects.PProfileReadOnly()
 
             With svcObj
                 .isNew = value.isNew
@@ -73,12 +73,12 @@ Namespace EntityTranslators
                 ' Each deleted list travels beside its current list, so removed rows reach the
                 ' service together with the kept ones. The ClientLists are copied to arrays
                 ' because Translate is called with array types.
-                .FoodRuleForProfileList = service.Translate(Of Services.FoodManagement.BusinessObjects.FoodRuleForProfile())(value.cFoodRuleForProfileList.ToArray())
-                .FoodRuleForProfileDeletedList = service.Translate(Of Services.FoodManagement.BusinessObjects.FoodRuleForProfile())(value.cFoodRuleForProfileDeletedList.ToArray())
-                .ModelForProfileList = service.Translate(Of Services.FoodManagement.BusinessObjects.ModelForProfile())(value.cModelForProfileList.ToArray())
-                .ModelForProfileDeletedList = service.Translate(Of Services.FoodManagement.BusinessObjects.ModelForProfile())(value.cModelForProfileDeletedList.ToArray())
-                .FoodChangeList = service.Translate(Of Services.FoodManagement.BusinessObjects.FoodChange())(value.cFoodChangeList.ToArray())
-                .FoodChangeDeletedList = service.Translate(Of Services.FoodManagement.BusinessObjects.FoodChange())(value.cFoodChangeDeletedList.ToArray())
+                .FoodRuleForProfileList = service.Translate(Of TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleForProfile())(value.cFoodRuleForProfileList.ToArray())
+                .FoodRuleForProfileDeletedList = service.Translate(Of TALMEBEX.Services.FoodManagement.BusinessObjects.FoodRuleForProfile())(value.cFoodRuleForProfileDeletedList.ToArray())
+                .ModelForProfileList = service.Translate(Of TALMEBEX.Services.FoodManagement.BusinessObjects.ModelForProfile())(value.cModelForProfileList.ToArray())
+                .ModelForProfileDeletedList = service.Translate(Of TALMEBEX.Services.FoodManagement.BusinessObjects.ModelForProfile())(value.cModelForProfileDeletedList.ToArray())
+                .FoodChangeList = service.Translate(Of TALMEBEX.Services.FoodManagement.BusinessObjects.FoodChange())(value.cFoodChangeList.ToArray())
+                .FoodChangeDeletedList = service.Translate(Of TALMEBEX.Services.FoodManagement.BusinessObjects.FoodChange())(value.cFoodChangeDeletedList.ToArray())
             End With
 
             Return svcObj
@@ -90,7 +90,7 @@ Namespace EntityTranslators
         ''' OriginalValues under its own property name. A new scalar needs both lines with a
         ''' matching key, or edits to it have nothing to compare against.
         ''' </summary>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.FoodManagement.BusinessObjects.PProfileReadOnly) As cPProfileReadOnly
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.FoodManagement.BusinessObjects.PProfileReadOnly) As cPProfileReadOnly
             Dim clsObj As New cPProfileReadOnly()
 
             With clsObj

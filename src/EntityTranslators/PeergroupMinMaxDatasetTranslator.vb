@@ -11,7 +11,7 @@ Namespace EntityTranslators
     ''' translated element by element through the service.
     ''' </summary>
     Public Class PeergroupMinMaxDatasetTranslator
-        Inherits EntityMapperTranslator(Of cPeergroupMinMaxDatasetEntity, Services.SystemAdministration.BusinessObjects.PeergroupMinMaxDatasetEntity)
+        Inherits EntityMapperTranslator(Of cPeergroupMinMaxDatasetEntity, TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupMinMaxDatasetEntity)
 
         Private _sessionId As Guid
 
@@ -32,7 +32,7 @@ Namespace EntityTranslators
             End Set
         End Property
 
-        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cPeergroupMinMaxDatasetEntity) As Services.SystemAdministration.BusinessObjects.PeergroupMinMaxDatasetEntity
+        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cPeergroupMinMaxDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupMinMaxDatasetEntity
             Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupMinMaxDatasetEntity
 
             With o

@@ -11,7 +11,7 @@ Namespace EntityTranslators
     ''' four lists travel together in one entity.
     ''' </summary>
     Public Class PeergroupWeightFactorsDatasetTranslator
-        Inherits EntityMapperTranslator(Of cPeergroupWeightFactorsDatasetEntity, Services.SystemAdministration.BusinessObjects.PeergroupWeightFactorsDatasetEntity)
+        Inherits EntityMapperTranslator(Of cPeergroupWeightFactorsDatasetEntity, TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupWeightFactorsDatasetEntity)
 
         Private _sessionId As Guid
 
@@ -32,7 +32,7 @@ Namespace EntityTranslators
             End Set
         End Property
 
-        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cPeergroupWeightFactorsDatasetEntity) As Services.SystemAdministration.BusinessObjects.PeergroupWeightFactorsDatasetEntity
+        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cPeergroupWeightFactorsDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupWeightFactorsDatasetEntity
             Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupWeightFactorsDatasetEntity
 
             With o

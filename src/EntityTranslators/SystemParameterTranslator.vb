@@ -7,7 +7,7 @@ Namespace EntityTranslators
     Public Class SystemParameterTranslator
         Inherits TALMEBEX.Infrastructure.Library.EntityTranslators.EntityMapperTranslator(Of _
             TALMEBEX.SystemParameterController.Interface.BusinessEntities.cSystemParameter, _
-            Services.SystemAdministration.BusinessObjects.SystemParameter)
+            TALMEBEX.Services.SystemAdministration.BusinessObjects.SystemParameter)
 
 #Region "Constructors"
 
@@ -40,8 +40,8 @@ Namespace EntityTranslators
         ''' Builds a new service object from the client entity and copies the isNew and isChanged
         ''' flags unchanged along with every field.
         ''' </summary>
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As SystemParameterController.Interface.BusinessEntities.cSystemParameter) As Services.SystemAdministration.BusinessObjects.SystemParameter
-            Dim systemParameter As New Services.SystemAdministration.BusinessObjects.SystemParameter()
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As SystemParameterController.Interface.BusinessEntities.cSystemParameter) As TALMEBEX.Services.SystemAdministration.BusinessObjects.SystemParameter
+            Dim systemParameter As New TALMEBEX.Services.SystemAdministration.BusinessObjects.SystemParameter()
 
             systemParameter.isNew = value.isNew
             systemParameter.isChanged = value.isChanged
@@ -78,7 +78,7 @@ Namespace EntityTranslators
         ''' Builds a client entity from a service object and records each field's starting value in
         ''' OriginalValues, keyed by the property name, for later change tracking.
         ''' </summary>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.SystemAdministration.BusinessObjects.SystemParameter) As SystemParameterController.Interface.BusinessEntities.cSystemParameter
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.SystemParameter) As SystemParameterController.Interface.BusinessEntities.cSystemParameter
             Dim systemParameter As New SystemParameterController.Interface.BusinessEntities.cSystemParameter()
 
             ' OriginalValues is cleared first so it holds only the keys added below, whatever the

@@ -7,7 +7,7 @@ Namespace EntityTranslators
     Public Class UIImagesDatasetTranslator
         Inherits TALMEBEX.Infrastructure.Library.EntityTranslators.EntityMapperTranslator(Of _
             TALMEBEX.UIOutputImageController.Interface.BusinessEntities.cUIImagesDatasetEntity, _
-            Services.SystemAdministration.BusinessObjects.UIImagesDatasetEntity)
+            TALMEBEX.Services.SystemAdministration.BusinessObjects.UIImagesDatasetEntity)
 
 #Region "Constructors"
 
@@ -39,14 +39,14 @@ Namespace EntityTranslators
         ''' Both client lists are copied to arrays and handed to service.Translate, which converts
         ''' each item. The deleted list travels separately from the kept list.
         ''' </summary>
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UIOutputImageController.Interface.BusinessEntities.cUIImagesDatasetEntity) As Services.SystemAdministration.BusinessObjects.UIImagesDatasetEntity
-            Dim uiImagesDatasetEntity As New Services.SystemAdministration.BusinessObjects.UIImagesDatasetEntity
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UIOutputImageController.Interface.BusinessEntities.cUIImagesDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.UIImagesDatasetEntity
+            Dim uiImagesDatasetEntity As New TALMEBEX.Services.SystemAdministration.BusinessObjects.UIImagesDatasetEntity
 
             ' SessionID on the outgoing object is always Nothing; this translator's SessionID
             ' property is not copied onto it.
             uiImagesDatasetEntity.SessionID = Nothing
-            uiImagesDatasetEntity.UIOutputImageList = service.Translate(Of Services.SystemAdministration.BusinessObjects.UIOutputImage())(value.cUIOutputImageList.ToArray())
-            uiImagesDatasetEntity.UIOutputImageDeletedList = service.Translate(Of Services.SystemAdministration.BusinessObjects.UIOutputImage())(value.cUIOutputImageDeletedList.ToArray())
+            uiImagesDatasetEntity.UIOutputImageList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputImage())(value.cUIOutputImageList.ToArray())
+            uiImagesDatasetEntity.UIOutputImageDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputImage())(value.cUIOutputImageDeletedList.ToArray())
 
             Return uiImagesDatasetEntity
         End Function
@@ -55,7 +55,7 @@ Namespace EntityTranslators
         ''' Each translated array is wrapped in a new ClientList, so the client works with its own
         ''' list type rather than raw arrays.
         ''' </summary>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.SystemAdministration.BusinessObjects.UIImagesDatasetEntity) As UIOutputImageController.Interface.BusinessEntities.cUIImagesDatasetEntity
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.UIImagesDatasetEntity) As UIOutputImageController.Interface.BusinessEntities.cUIImagesDatasetEntity
             Dim cUIImagesDatasetEntity As New UIOutputImageController.Interface.BusinessEntities.cUIImagesDatasetEntity
 
             Dim cUIOutputImageList = service.Translate(Of UIOutputImageController.Interface.BusinessEntities.cUIOutputImage())(value.UIOutputImageList)

@@ -8,7 +8,7 @@ Namespace EntityTranslators
     Public Class UIOutputImageTranslator
         Inherits TALMEBEX.Infrastructure.Library.EntityTranslators.EntityMapperTranslator(Of _
             TALMEBEX.UIOutputImageController.Interface.BusinessEntities.cUIOutputImage, _
-            Services.SystemAdministration.BusinessObjects.UIOutputImage)
+            TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputImage)
 
 #Region "Constructors"
 
@@ -40,8 +40,8 @@ Namespace EntityTranslators
         ''' isNew decides the insert stamp. A new image gets the current UTC time as InsertDt; an
         ''' existing one keeps its stored InsertDt, so sending it again never moves that value.
         ''' </summary>
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UIOutputImageController.Interface.BusinessEntities.cUIOutputImage) As Services.SystemAdministration.BusinessObjects.UIOutputImage
-            Dim uiOutputImage As New Services.SystemAdministration.BusinessObjects.UIOutputImage()
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UIOutputImageController.Interface.BusinessEntities.cUIOutputImage) As TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputImage
+            Dim uiOutputImage As New TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputImage()
 
             uiOutputImage.isNew = value.isNew
             uiOutputImage.isChanged = value.isChanged
@@ -63,7 +63,7 @@ Namespace EntityTranslators
         ''' Builds a client image and records each mapped field in OriginalValues under its property
         ''' name.
         ''' </summary>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.SystemAdministration.BusinessObjects.UIOutputImage) As UIOutputImageController.Interface.BusinessEntities.cUIOutputImage
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputImage) As UIOutputImageController.Interface.BusinessEntities.cUIOutputImage
             Dim uiOutputImage As New UIOutputImageController.Interface.BusinessEntities.cUIOutputImage
 
             uiOutputImage.OriginalValues.Clear()

@@ -7,7 +7,7 @@ Namespace EntityTranslators
     Public Class UIOutputTemplateDatasetTranslator
         Inherits TALMEBEX.Infrastructure.Library.EntityTranslators.EntityMapperTranslator(Of _
             TALMEBEX.UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateDatasetEntity, _
-            Services.SystemAdministration.BusinessObjects.UIOutputTemplateDatasetEntity)
+            TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputTemplateDatasetEntity)
 
 #Region "Constructors"
 
@@ -39,14 +39,14 @@ Namespace EntityTranslators
         ''' Both client lists are copied to arrays and handed to service.Translate, which converts
         ''' each template. Kept and deleted entries stay in separate lists on the service object.
         ''' </summary>
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateDatasetEntity) As Services.SystemAdministration.BusinessObjects.UIOutputTemplateDatasetEntity
-            Dim uiOutputTemplateDatasetEntity As New Services.SystemAdministration.BusinessObjects.UIOutputTemplateDatasetEntity
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputTemplateDatasetEntity
+            Dim uiOutputTemplateDatasetEntity As New TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputTemplateDatasetEntity
 
             ' SessionID on the outgoing object is always Nothing; this translator's SessionID
             ' property is not copied onto it.
             uiOutputTemplateDatasetEntity.SessionID = Nothing
-            uiOutputTemplateDatasetEntity.UIOutputTemplateReadOnlyList = service.Translate(Of Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly())(value.cUIOutputTemplateReadOnlyList.ToArray())
-            uiOutputTemplateDatasetEntity.UIOutputTemplateReadOnlyDeletedList = service.Translate(Of Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly())(value.cUIOutputTemplateReadOnlyDeletedList.ToArray())
+            uiOutputTemplateDatasetEntity.UIOutputTemplateReadOnlyList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly())(value.cUIOutputTemplateReadOnlyList.ToArray())
+            uiOutputTemplateDatasetEntity.UIOutputTemplateReadOnlyDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly())(value.cUIOutputTemplateReadOnlyDeletedList.ToArray())
 
             Return uiOutputTemplateDatasetEntity
         End Function
@@ -55,7 +55,7 @@ Namespace EntityTranslators
         ''' Each translated array is wrapped in a new ClientList, so the client holds its own list
         ''' type. Kept and deleted templates remain in separate lists.
         ''' </summary>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.SystemAdministration.BusinessObjects.UIOutputTemplateDatasetEntity) As UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateDatasetEntity
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputTemplateDatasetEntity) As UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateDatasetEntity
             Dim cUIOutputTemplateDatasetEntity As New UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateDatasetEntity
 
             Dim cUIOutputTemplateReadOnlyList = service.Translate(Of UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateReadOnly())(value.UIOutputTemplateReadOnlyList)

@@ -8,7 +8,7 @@ Namespace EntityTranslators
     Public Class UIOutputTemplateReadOnlyTranslator
         Inherits TALMEBEX.Infrastructure.Library.EntityTranslators.EntityMapperTranslator(Of _
             TALMEBEX.UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateReadOnly, _
-            Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly)
+            TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly)
 
 #Region "Constructors"
 
@@ -43,8 +43,8 @@ Namespace EntityTranslators
         ''' Only the isNew and isChanged flags go out with Name and CSListingCd. No ID or time
         ''' stamps are sent.
         ''' </summary>
-        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateReadOnly) As Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly
-            Dim uiOutputTemplateReadOnly As New Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly()
+        Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateReadOnly) As TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly
+            Dim uiOutputTemplateReadOnly As New TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly()
 
             uiOutputTemplateReadOnly.isNew = value.isNew
             uiOutputTemplateReadOnly.isChanged = value.isChanged
@@ -59,7 +59,7 @@ Namespace EntityTranslators
         ''' Builds a client template and records Name and CSListingCd in OriginalValues, after
         ''' clearing any existing entries.
         ''' </summary>
-        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly) As UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateReadOnly
+        Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.UIOutputTemplateReadOnly) As UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateReadOnly
             Dim uiOutputTemplateReadOnly As New UIOutputTemplateController.Interface.BusinessEntities.cUIOutputTemplateReadOnly
 
             uiOutputTemplateReadOnly.OriginalValues.Clear()

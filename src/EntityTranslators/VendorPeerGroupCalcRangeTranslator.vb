@@ -10,7 +10,7 @@ Namespace EntityTranslators
     ''' load it snapshots the stored values and adds local-time and display copies.
     ''' </summary>
     Public Class VendorPeerGroupCalcRangeTranslator
-        Inherits EntityMapperTranslator(Of cVendorPeerGroupCalcRange, Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange)
+        Inherits EntityMapperTranslator(Of cVendorPeerGroupCalcRange, TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange)
 
         Private _stfpId As Guid
 
@@ -31,7 +31,7 @@ Namespace EntityTranslators
             End Set
         End Property
 
-        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cVendorPeerGroupCalcRange) As Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange
+        Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cVendorPeerGroupCalcRange) As TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange
             Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange
 
             With o

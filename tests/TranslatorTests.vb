@@ -1,0 +1,45 @@
+Imports TALMEBEX.CacheConfigController.EntityTranslators
+Imports TALMEBEX.CacheConfigController.Interface.BusinessEntities
+Imports TALMEBEX.Infrastructure.Library.Services
+Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class TranslatorTests
+
+    <Fact()> _
+    Public Sub CacheConfigDatasetRoundTripKeepsEveryValue()
+        Dim service As New EntityTranslatorService()
+        service.RegisterEntityTranslator(New CacheConfigDatasetTranslator())
+        service.RegisterEntityTranslator(New CacheConfigTranslator())
+        Dim first As New CacheConfig With {.ID = Guid.NewGuid(), .CacheKey = "Code", .CCVersionNr = 7, .CheckOnStart = True, .CacheType = "A", .InMemory = True}
+        Dim second As New CacheConfig With {.ID = Guid.NewGuid(), .CacheKey = "Errors", .CCVersionNr = 255}
+        Dim deleted As New CacheConfig With {.ID = Guid.NewGuid(), .CacheKey = "Old", .CCVersionNr = 1}
+        Dim dataset As New CacheConfigDatasetEntity With {.CacheConfigList = {first, second}, .CacheConfigDeletedList = {deleted}}
+
+        Dim client As cCacheConfigDatasetEntity = service.Translate(Of cCacheConfigDatasetEntity)(dataset)
+
+        Assert.Equal(2, client.cCacheConfigList.Count)
+        Assert.Equal("Old", client.cCacheConfigDeletedList(0).CacheKey)
+        Dim code As cCacheConfig = client.cCacheConfigList(0)
+        Assert.Equal(first.ID, code.OriginalValues("ID"))
+        Assert.Equal(CByte(7), code.OriginalValues("CCVersionNr"))
+        code.isChanged = True
+
+        Dim back As CacheConfigDatasetEntity = service.Translate(Of CacheConfigDatasetEntity)(client)
+
+        Assert.Equal(2, back.CacheConfigList.Length)
+        Dim roundTrip As CacheConfig = back.CacheConfigList(0)
+        Assert.Equal(first.ID, roundTrip.ID)
+        Assert.Equal("Code", roundTrip.CacheKey)
+        Assert.Equal(CByte(7), roundTrip.CCVersionNr)
+        Assert.True(roundTrip.CheckOnStart)
+        Assert.Equal("A", roundTrip.CacheType)
+        Assert.True(roundTrip.InMemory)
+        Assert.True(roundTrip.IsChanged)
+        Assert.Equal(CByte(255), back.CacheConfigList(1).CCVersionNr)
+        Assert.Equal(deleted.ID, back.CacheConfigDeletedList(0).ID)
+    End Sub
+
+End Class
