@@ -2,6 +2,7 @@ Imports TALMEBEX.CacheConfigController.EntityTranslators
 Imports TALMEBEX.CacheConfigController.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Library.Services
 Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
+Imports TALMEBEX.CodeController.Interface.BusinessEntities
 Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -40,6 +41,32 @@ Public Class TranslatorTests
         Assert.True(roundTrip.IsChanged)
         Assert.Equal(CByte(255), back.CacheConfigList(1).CCVersionNr)
         Assert.Equal(deleted.ID, back.CacheConfigDeletedList(0).ID)
+    End Sub
+
+    <Fact()> _
+    Public Sub CodeTypesArriveWithTheirCodesAndForeignLanguageCodes()
+        Dim service As New EntityTranslatorService()
+        service.RegisterEntityTranslator(New ListManagementDatasetTranslator())
+        service.RegisterEntityTranslator(New CodeTypeTranslator())
+        service.RegisterEntityTranslator(New CodeTranslator())
+        service.RegisterEntityTranslator(New CodeForeignLanguageTranslator())
+        Dim spanish As New CodeForeignLanguage With {.ID = Guid.NewGuid(), .LongDC = "Rojo", .OutputLanguageCd = "ES", .Insertdt = New Date(2026, 1, 2, 3, 4, 5, DateTimeKind.Utc)}
+        Dim red As New Code With {.ID = Guid.NewGuid(), .AssignedCd = "R", .LongDc = "Red", .DisplaySeqNr = 3, .CodeForeignLanguageList = {spanish}, .CodeForeignLanguageDeletedList = {}}
+        Dim colour As New CodeType With {.ID = Guid.NewGuid(), .ShortDc = "COLOR", .CodeList = {red}, .CodeDeletedList = {}}
+        Dim dataset As New ListManagementDatasetEntity With {.CodeTypeList = {colour}, .CodeTypeDeletedList = {}, .ServiceMessages = {"ok"}}
+
+        Dim client As cListManagementDatasetEntity = service.Translate(Of cListManagementDatasetEntity)(dataset)
+
+        Dim codeType As cCodeType = client.cCodeTypeList.Single()
+        Assert.Equal("COLOR", codeType.ShortDc)
+        Dim code As cCode = codeType.cCodeList.Single()
+        Assert.Equal("R", code.AssignedCd)
+        Assert.Equal(3, code.DisplaySeqNr)
+        Dim foreign As cCodeForeignLanguage = code.cCodeForeignLanguageList.Single()
+        Assert.Equal("Rojo", foreign.LongDC)
+        Assert.Equal("ES", foreign.OutputLanguageCd)
+        Assert.Equal(spanish.Insertdt.ToLocalTime(), foreign.LocalInsertDt)
+        Assert.Equal("ok", client.cServiceMessages.Single())
     End Sub
 
 End Class

@@ -40,6 +40,12 @@ Namespace TALMEBEX.LAClinicCountiesController.Interface.BusinessEntities
 
     <Serializable()> _
     Public Class cLocalAgency
+        Inherits cWICBusinessObject
+
+        Public Property ID As Guid
+        Public Property Name As String
+        Public Property cClinicListList As New ClientList(Of cClinicList)
+        Public Property cClinicListDeletedList As New ClientList(Of cClinicList)
     End Class
 
 End Namespace

@@ -438,6 +438,12 @@ Namespace TALMEBEX.Services.SystemAdministration.BusinessObjects
     End Class
 
     Public Class LocalAgency
+        Public Property ID As Guid
+        Public Property Name As String
+        Public Property isChanged As Boolean
+        Public Property isNew As Boolean
+        Public Property ClinicListList As ClinicList()
+        Public Property ClinicListDeletedList As ClinicList()
     End Class
 
     Public Class NonSerializedInventoryCategoryReadonly
@@ -1157,6 +1163,32 @@ Namespace TALMEBEX.Services.SystemAdministration.BusinessObjects
         Public Property SessionID As Guid
         Public Property AppointmentDurationDeletedList As AppointmentDuration()
         Public Property AppointmentDurationList As AppointmentDuration()
+    End Class
+
+    Public Class BFPCReadonly
+        Public Property ID As Guid
+        Public Property Name As String
+        Public Property isChanged As Boolean
+        Public Property isNew As Boolean
+    End Class
+
+    Public Class BFPCReadOnlyDatasetEntity
+        Public Property SessionID As Guid
+        Public Property BFPCReadonlyList As BFPCReadonly()
+        Public Property BFPCReadonlyDeletedList As BFPCReadonly()
+    End Class
+
+    Public Class BFPCDocType
+        Public Property ID As Guid
+        Public Property Description As String
+        Public Property isChanged As Boolean
+        Public Property isNew As Boolean
+    End Class
+
+    Public Class BFPCDocumentationDatasetEntity
+        Public Property SessionID As Guid
+        Public Property BFPCDocTypeList As BFPCDocType()
+        Public Property BFPCDocTypeDeletedList As BFPCDocType()
     End Class
 
 End Namespace
