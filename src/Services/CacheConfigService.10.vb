@@ -38,6 +38,13 @@ Partial Public Class CacheConfigService
     'injected by CAB
 
 
+    ''' <summary>
+    ''' Checks the "VendorViolation" key and returns whether it changed.
+    ''' </summary>
+    Private Function GetVendorViolation(ByVal configList As ConcurrentBag(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
+        Return CheckIfVersionChanged(configList, versions, "VendorViolation")
+    End Function
+
     Private Sub GetVendorViolation(ByVal configList As ConcurrentBag(Of cCacheConfig))
         Dim criterias As New Hashtable
         criterias.Add("CacheKey", "VendorViolation")
@@ -367,9 +374,9 @@ Partial Public Class CacheConfigService
     Public Sub UpdateWholeSaler() Implements TALMEBEX.CacheConfigController.Interface.Services.ICacheConfigService.UpdateWholeSaler
         Dim configList As ClientList(Of cCacheConfig) = GetCacheConfigs()
         Dim criterias As New Hashtable
-        criterias.Add("CacheKey", "WS")
+        criterias.Add("CacheKey", "Wholesaler")
         Dim thisConfig As cCacheConfig = configList.FindFirstInTheList(criterias)
-        ' This uses the same wrap as UpdateChain, so 255 becomes 1. It expects a "WS" entry in
+        ' This uses the same wrap as UpdateChain, so 255 becomes 1. It expects a "Wholesaler" entry in
         ' configList.
         If thisConfig.CCVersionNr = 255 Then
             thisConfig.CCVersionNr = 0
@@ -547,6 +554,18 @@ Partial Public Class CacheConfigService
             doWait = False
         End If
         Return doWait
+    End Function
+
+    ''' <summary>
+    ''' Checks the "AptDetail" key and, when it changed, loads the appointment details through
+    ''' GetWICAppointmentCache, which keeps its own "Version" item.
+    ''' </summary>
+    Private Function GetAppointmentDetails(ByVal configList As ConcurrentBag(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
+        Dim versionChanged As Boolean = CheckIfVersionChanged(configList, versions, "AptDetail")
+        If versionChanged Then
+            GetWICAppointmentCache()
+        End If
+        Return versionChanged
     End Function
 
     Public Sub GetWICAppointmentCache() Implements TALMEBEX.CacheConfigController.Interface.Services.ICacheConfigService.GetWICAppointmentCache

@@ -222,40 +222,57 @@ Namespace Services
             Dim sameVersion = CheckIfVersionChanged(configList, versions, "ZipCode")
 
             If sameVersion Then 'Only load the data if the versions are different 
-                SyncLock "ZipCode"
-                    Dim errorCount As Byte = 0
-                    Dim goAhead As Boolean = True
-                    While goAhead
-                        Try
-                            Dim cacheManager As ApplicationBlocks.Caching.CacheManager = ApplicationBlocks.Caching.CacheFactory.GetCacheManager("ZipCode")
-                            ' The flush is skipped when no cache manager is returned.
-                            If (Not cacheManager Is Nothing) Then
-                                cacheManager.Flush() 'flush the current cache
-                            End If
-                            goAhead = False
-                        Catch ex As System.IO.IsolatedStorage.IsolatedStorageException
-                            If errorCount > 5 Then
-                                Throw
-                            Else
-                                errorCount += 1
-                                Thread.Sleep(2000)
-                            End If
-                        Catch ex As System.IO.IOException
-                            If errorCount > 5 Then
-                                Throw
-                            Else
-                                errorCount += 1
-                                Thread.Sleep(2000)
-                            End If
-                        Catch ex As Exception
-                            Throw
-                        End Try
-                    End While
-                End SyncLock
+                FlushCache("ZipCode")
             End If
             ' Returns the version check result whether or not the flush ran.
             Return sameVersion
         End Function
+
+        ''' <summary>
+        ''' Same as ClearZipCodes for the other caches whose data this module does not load: when
+        ''' the key's version changed, the cache of that name is flushed. Returns the check.
+        ''' </summary>
+        Private Function ClearCache(ByVal configList As ConcurrentBag(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short), ByVal cacheKey As String) As Boolean
+            Dim versionChanged As Boolean = CheckIfVersionChanged(configList, versions, cacheKey)
+            If versionChanged Then
+                FlushCache(cacheKey)
+            End If
+            Return versionChanged
+        End Function
+
+        Private Sub FlushCache(ByVal cacheKey As String)
+            ' The interned key is the same object as the literal that other code locks on.
+            SyncLock String.Intern(cacheKey)
+                Dim errorCount As Byte = 0
+                Dim goAhead As Boolean = True
+                While goAhead
+                    Try
+                        Dim cacheManager As ApplicationBlocks.Caching.CacheManager = ApplicationBlocks.Caching.CacheFactory.GetCacheManager(cacheKey)
+                        ' The flush is skipped when no cache manager is returned.
+                        If (Not cacheManager Is Nothing) Then
+                            cacheManager.Flush() 'flush the current cache
+                        End If
+                        goAhead = False
+                    Catch ex As System.IO.IsolatedStorage.IsolatedStorageException
+                        If errorCount > 5 Then
+                            Throw
+                        Else
+                            errorCount += 1
+                            Thread.Sleep(2000)
+                        End If
+                    Catch ex As System.IO.IOException
+                        If errorCount > 5 Then
+                            Throw
+                        Else
+                            errorCount += 1
+                            Thread.Sleep(2000)
+                        End If
+                    Catch ex As Exception
+                        Throw
+                    End Try
+                End While
+            End SyncLock
+        End Sub
 
         Private Sub GetCodes(ByVal versionChanged As Boolean)
             If versionChanged Then 'Only load the data if the versions are different 
@@ -318,6 +335,12 @@ Namespace Services
         Private Function GetCodes(ByVal configList As ClientList(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
             ' Loads only when CheckIfVersionChanged returns True. The same value is returned so
             ' the caller can tell whether a reload happened.
+            Dim sameVersion = CheckIfVersionChanged(configList, versions, "Code")
+            GetCodes(sameVersion)
+            Return sameVersion
+        End Function
+
+        Private Function GetCodes(ByVal configList As ConcurrentBag(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
             Dim sameVersion = CheckIfVersionChanged(configList, versions, "Code")
             GetCodes(sameVersion)
             Return sameVersion
@@ -535,6 +558,12 @@ Namespace Services
         Private Function GetErrors(ByVal configList As ClientList(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
             Dim sameVersion = CheckIfVersionChanged(configList, versions, "Errors")
 
+            GetErrors(sameVersion)
+            Return sameVersion
+        End Function
+
+        Private Function GetErrors(ByVal configList As ConcurrentBag(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
+            Dim sameVersion = CheckIfVersionChanged(configList, versions, "Errors")
             GetErrors(sameVersion)
             Return sameVersion
         End Function

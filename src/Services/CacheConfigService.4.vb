@@ -220,6 +220,12 @@ Namespace Services
             Return versionDoesNotMatch
         End Function
 
+        Private Function GetSystemParams(ByVal configList As ConcurrentBag(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
+            Dim versionDoesNotMatch As Boolean = CheckIfVersionChanged(configList, versions, "SystemParam")
+            GetSystemParams(versionDoesNotMatch)
+            Return versionDoesNotMatch
+        End Function
+
         ''' <summary>
         ''' Gets the agencies, if the version changed from the server response
         ''' </summary>
@@ -313,6 +319,15 @@ Namespace Services
             GetAgencies(versionDoesNotMatch)
             ' Clinic flags in the signed-in user's login data are refreshed only when the agency
             ' version changed, after the agency cache has been rewritten.
+            If versionDoesNotMatch Then
+                UpdateMyClinics()
+            End If
+            Return versionDoesNotMatch
+        End Function
+
+        Private Function GetAgencies(ByVal configList As ConcurrentBag(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
+            Dim versionDoesNotMatch As Boolean = CheckIfVersionChanged(configList, versions, "Agency")
+            GetAgencies(versionDoesNotMatch)
             If versionDoesNotMatch Then
                 UpdateMyClinics()
             End If

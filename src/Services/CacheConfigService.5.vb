@@ -11,9 +11,6 @@ Imports TALMEBEX.CacheConfigController.EntityTranslators
 Imports TALMEBEX.Infrastructure.Interface.UI
 Imports System.Collections.Concurrent
 Imports System.Threading
-Imports TALMEBEX.SystemAdminProxyService.ISystemAdminProxyService
-Imports TALMEBEX.SystemAdminSchedulerProxyService.ISystemAdminSchedulerProxyService
-Imports TALMEBEX.SystemAdminCSProxyService.ISystemAdminClinicService
 
 
 Namespace Services

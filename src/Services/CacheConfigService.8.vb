@@ -546,13 +546,19 @@ Namespace Services
 #Region " Web Service Facade methods "
 
         ''' <summary>
-        ''' Only the ClientList overload exists for class titles.
+        ''' Checks the "ClassTitle" key and reloads the class titles when it changed.
         ''' </summary>
         Private Function GetNutritionClassTitles(ByVal configList As ClientList(Of [Interface].BusinessEntities.cCacheConfig), ByVal versions As Concurrent.ConcurrentDictionary(Of String, Short)) As Boolean
             ' get data
             Dim versionChanged As Boolean = CheckIfVersionChanged(configList, versions, "ClassTitle")
             GetNutritionClassTitles(versionChanged)
 
+            Return versionChanged
+        End Function
+
+        Private Function GetNutritionClassTitles(ByVal configList As Concurrent.ConcurrentBag(Of [Interface].BusinessEntities.cCacheConfig), ByVal versions As Concurrent.ConcurrentDictionary(Of String, Short)) As Boolean
+            Dim versionChanged As Boolean = CheckIfVersionChanged(configList, versions, "ClassTitle")
+            GetNutritionClassTitles(versionChanged)
             Return versionChanged
         End Function
 

@@ -45,7 +45,7 @@ Partial Public Class CacheConfigService
             SyncLock "State" 'lock the operation to relay
 
                 InstantiateSystemAdminProxyService()
-                Dim userId As Integer = _loginService.GetUserApplicationSetting().UserID
+                Dim userId As String = _loginService.GetUserApplicationSetting().UserID
                 Dim translator As New AdminUtilityDatasetTranslator()
                 Dim translator1 As New StateReadOnlyTranslator()
                 _translatorService.RegisterEntityTranslator(translator)
@@ -104,6 +104,12 @@ Partial Public Class CacheConfigService
         GetStates(versionChanged)
         Return versionChanged
 
+    End Function
+
+    Private Function GetStates(ByVal configList As ConcurrentBag(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
+        Dim versionChanged As Boolean = CheckIfVersionChanged(configList, versions, "State")
+        GetStates(versionChanged)
+        Return versionChanged
     End Function
 
     ''' <summary>
@@ -250,19 +256,18 @@ Partial Public Class CacheConfigService
             Dim getNutritionSessionValidStateTask As Boolean = False
 
             Dim nutritionSessionValidState As Task(Of Boolean) = Task(Of Boolean).Factory.StartNew(Function() _
-                                                                                                          GetNutritionSessionValidState(
-                                                                                                          configList, versions))
+                                                                                                          ClearCache(configList, versions, "NutritionSessionValidState"))
             nutritionSessionValidState.ContinueWith(Sub(t)
                                                         getNutritionSessionValidStateTask = t.Result
                                                     End Sub)
             Dim tasks As New List(Of Task(Of Boolean))()
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetFirstNames(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetLastNames(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetExtensions(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetDnQCodes(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetNutritionRiskFactorTypes(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetNutritionRiskDetailCodes(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetMoveOutReasons(configList, versions)))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "FirstNames")))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "LastNames")))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "Extensions")))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "DnQCodes")))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "NutritionRiskFactorTypes")))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "NutritionRiskDetailCodes")))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "MoveOutReasons")))
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetStates(configList, versions)))
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetErrors(configList, versions)))
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetUIOutputImages(configList, versions)))
@@ -271,14 +276,14 @@ Partial Public Class CacheConfigService
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetCodes(configList, versions)))
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetOrganizations(configList, versions)))
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetSystemParams(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetOperations(configList, versions)))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetNonSerializedInventoryCategory(configList, versions)))
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetAppointmentDetails(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetDeniedFreeFormReasons(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetNutrients(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetQuantityUnits(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetFPLevels(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetProgTypes(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetPregnancyStatuses(configList, versions)))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "DeniedFreeFormReasons")))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "Nutrients")))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "QuantityUnits")))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "FPLevels")))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetProgramParticipation(configList, versions)))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "PregnancyStatuses")))
 
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetIncomeGuideline(configList, versions)))
 
@@ -382,8 +387,7 @@ Partial Public Class CacheConfigService
             _systemAdminProxyService.IsMySessionGood()
 
             Dim fmSessionValidState As Task(Of Boolean) = Task(Of Boolean).Factory.StartNew(Function() _
-                                                                                                   GetFMSessionValidState(
-                                                                                                    configList, versions))
+                                                                                                   ClearCache(configList, versions, "FMSessionValidState"))
             fmSessionValidState.ContinueWith(Sub(t)
                                                  invalidSessionChange = t.Result
                                              End Sub)
@@ -454,8 +458,7 @@ Partial Public Class CacheConfigService
             Dim getVMSessionValidStateTask As Boolean = False
 
             Dim vmSessionValidState As Task(Of Boolean) = Task(Of Boolean).Factory.StartNew(Function() _
-                                                                                                   GetVMSessionValidState(
-                                                                                                    configList, versions))
+                                                                                                   ClearCache(configList, versions, "VMSessionValidState"))
             vmSessionValidState.ContinueWith(Sub(t)
                                                  getVMSessionValidStateTask = t.Result
                                              End Sub)
@@ -468,8 +471,8 @@ Partial Public Class CacheConfigService
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetNutritionTopics(configList, versions)))
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetAgencies(configList, versions)))
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetOrganizations(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetAgencyTypes(configList, versions)))
-            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetVendorEvaluator(configList, versions)))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "AgencyTypes")))
+            tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "VendorEvaluator")))
 
             Task.WaitAll(tasks.ToArray())
 
