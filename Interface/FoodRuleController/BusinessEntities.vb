@@ -56,7 +56,14 @@ Namespace TALMEBEX.FoodRuleController.Interface.BusinessEntities
         Public Property SentDtTmAsSaved As Date?
         Public Property SentDtTmDate As Date
         Public Property SentIn As Boolean
-        Public Property Status As String
+        ''' <summary>
+        ''' "A" (active) while today lies between EffectiveDt and EndDt, else "I".
+        ''' </summary>
+        Public ReadOnly Property Status As String
+            Get
+                Return If(Me.EffectiveDt <= Date.Now AndAlso Date.Now <= Me.EndDt, "A", "I")
+            End Get
+        End Property
         Public Property StoredUPC As String
         Public Property TypeCd As String
         Public Property UnitofMeasureCd As String
@@ -72,7 +79,7 @@ Namespace TALMEBEX.FoodRuleController.Interface.BusinessEntities
         Public Property cDetailProductReadOnlyDeletedList As New ClientList(Of cDetailProductReadOnly)
         Public Property cDetailProductReadOnlyList As New ClientList(Of cDetailProductReadOnly)
         Public Property cServiceMessages As New ClientList(Of String)
-        Public Property DistinctProducts As System.Collections.Concurrent.ConcurrentDictionary(Of String, cProductReadOnly)
+        Public Property DistinctProducts As New System.Collections.Concurrent.ConcurrentDictionary(Of String, cProductReadOnly)
     End Class
 
     <Serializable()> _
@@ -408,7 +415,15 @@ Namespace TALMEBEX.FoodRuleController.Interface.BusinessEntities
         Public Property ShortName As String
         Public Property SubCategoryNr As Integer
         Public Property UOMCd As String
-        Public Property Upc As String
+        ''' <summary>
+        ''' The UPC of the product's first detail product, in its containers; empty when it has none.
+        ''' </summary>
+        Public ReadOnly Property Upc As String
+            Get
+                Dim detailProduct As cDetailProductReadOnly = Me.cProdContainerReadOnlyList.SelectMany(Function(c) c.cDetailProductReadOnlyList).FirstOrDefault()
+                Return If(detailProduct Is Nothing, String.Empty, detailProduct.UPC)
+            End Get
+        End Property
         Public Property cFRProdReadOnlyDeletedList As New ClientList(Of cFRProdReadOnly)
         Public Property cFRProdReadOnlyList As New ClientList(Of cFRProdReadOnly)
         Public Property cProdContainerReadOnlyDeletedList As New ClientList(Of cProdContainerReadOnly)

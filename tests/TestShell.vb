@@ -1,0 +1,93 @@
+Imports System.IO
+Imports System.Xml.Serialization
+Imports Microsoft.Practices.CompositeUI
+Imports TALMEBEX.ApplicationBlocks.Caching
+Imports TALMEBEX.CacheConfigController
+Imports TALMEBEX.CacheConfigController.Interface.Services
+Imports TALMEBEX.Infrastructure.Interface.Services
+Imports TALMEBEX.Infrastructure.Library.Services
+Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
+Imports TALMEBEX.Stubs
+
+''' <summary>
+''' Sets up the root WorkItem as the start does: the translator service, the server replacement on
+''' a data folder of the test's own, the stand-ins, sign-in, and the module loaded.
+''' </summary>
+Public Class TestShell
+    Public Const UserId As String = "jdoe"
+
+    Public ReadOnly DataFolder As String = Path.Combine(Path.GetTempPath(), "talmebex-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Root As New WorkItem()
+    Public ReadOnly Server As ServerProxy
+    Public ReadOnly Vendors As New VendorService()
+    Private _service As ICacheConfigService
+
+    ''' <summary>
+    ''' Empties the version store and the named caches, so every key counts as changed.
+    ''' </summary>
+    Public Sub New(ByVal ParamArray cachesToFlush As String())
+        Directory.CreateDirectory(Me.DataFolder)
+        CacheFactory.GetCacheManager("Versions").Flush()
+        For Each name As String In cachesToFlush
+            CacheFactory.GetCacheManager(name).Flush()
+        Next
+        Me.Server = New ServerProxy(Me.DataFolder)
+        Me.Root.Services.Add(Of IEntityTranslatorService)(New EntityTranslatorService())
+        Me.Root.Services.Add(Of SystemAdminProxyService.ISystemAdminProxyService)(Me.Server)
+        Me.Root.Services.Add(Of SystemAdminCSProxyService.ISystemAdminClinicService)(Me.Server)
+        Me.Root.Services.Add(Of SystemAdminVMProxyService.ISystemAdminVMProxyService)(Me.Server)
+        Me.Root.Services.Add(Of SystemAdminOPProxyService.ISystemAdminOPProxyService)(Me.Server)
+        Me.Root.Services.Add(Of SystemAdminSchedulerProxyService.ISystemAdminSchedulerProxyService)(Me.Server)
+        Me.Root.Services.Add(Of FoodManagementProxyService.IFoodManagementProxyService)(Me.Server)
+        Me.Root.Services.Add(Of VendorManagementController.Interface.Services.IVendorService)(Me.Vendors)
+        Me.Root.Services.Add(Of LAClinicCountiesController.Interface.Services.ILocalAgencyService)(New LocalAgencyService())
+        Me.Root.Services.Add(Of SystemParameterController.Interface.Services.ISystemParameterService)(New SystemParameterService())
+    End Sub
+
+    ''' <summary>
+    ''' Signs in and loads the module as the shell does, on the first use.
+    ''' </summary>
+    Public ReadOnly Property Service() As ICacheConfigService
+        Get
+            If Me._service Is Nothing Then
+                Dim login As New LoginService(UserId, False)
+                login.SignIn(Me.DataFolder)
+                Me.Root.Services.Add(Of LoginController.Interface.Services.ILoginService)(login)
+                Dim moduleInit As ModuleInitializer = Me.Root.Items.AddNew(Of ModuleInitializer)()
+                moduleInit.AddServices()
+                moduleInit.Load()
+                Me._service = Me.Root.Services.Get(Of ICacheConfigService)(True)
+            End If
+            Return Me._service
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Writes the data file the server replacement reads for a call.
+    ''' </summary>
+    Public Sub Write(ByVal methodName As String, ByVal value As Object)
+        Using stream As New FileStream(Path.Combine(Me.DataFolder, methodName & ".xml"), FileMode.Create)
+            Dim serializer As New XmlSerializer(value.GetType())
+            serializer.Serialize(stream, value)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Writes the server's cache configs: each key at the version given, none checked on start.
+    ''' </summary>
+    Public Sub Configs(ByVal version As Byte, ByVal ParamArray keys As String())
+        Me.Write("GetCacheConfigs", New CacheConfigDatasetEntity With {
+            .CacheConfigList = keys.Select(Function(k) New CacheConfig With {.ID = Guid.NewGuid(), .CacheKey = k, .CCVersionNr = version}).ToArray()})
+    End Sub
+
+    ''' <summary>
+    ''' The server's version of a key, as the data file now holds it.
+    ''' </summary>
+    Public Function ServerVersion(ByVal key As String) As Byte
+        Return Me.Server.GetCacheConfigs().CacheConfigList.Single(Function(c) c.CacheKey = key).CCVersionNr
+    End Function
+
+    Public Shared Function Cached(ByVal cacheName As String, Optional ByVal key As String = "Data") As Object
+        Return CacheFactory.GetCacheManager(cacheName).GetData(key)
+    End Function
+End Class
