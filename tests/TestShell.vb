@@ -11,7 +11,8 @@ Imports TALMEBEX.Stubs
 
 ''' <summary>
 ''' Sets up the root WorkItem as the start does: the translator service, the server replacement on
-''' a data folder of the test's own, the stand-ins, sign-in, and the module loaded.
+''' a data folder of the test's own (a copy of the shipped data set, which the test changes as it
+''' needs), the stand-ins, sign-in, and the module loaded.
 ''' </summary>
 Public Class TestShell
     Public Const UserId As String = "jdoe"
@@ -27,6 +28,9 @@ Public Class TestShell
     ''' </summary>
     Public Sub New(ByVal ParamArray cachesToFlush As String())
         Directory.CreateDirectory(Me.DataFolder)
+        For Each file As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data"))
+            IO.File.Copy(file, Path.Combine(Me.DataFolder, Path.GetFileName(file)))
+        Next
         CacheFactory.GetCacheManager("Versions").Flush()
         For Each name As String In cachesToFlush
             CacheFactory.GetCacheManager(name).Flush()
@@ -91,3 +95,22 @@ Public Class TestShell
         Return CacheFactory.GetCacheManager(cacheName).GetData(key)
     End Function
 End Class
+
+''' <summary>
+''' Assertions on what the caches hold.
+''' </summary>
+Public Module CacheAssert
+    ''' <summary>
+    ''' Each named cache holds a non-empty list under "Data".
+    ''' </summary>
+    Public Sub Loaded(ByVal ParamArray cacheNames As String())
+        For Each name As String In cacheNames
+            Dim data As ICollection = TryCast(TestShell.Cached(name), ICollection)
+            Xunit.Assert.True(data IsNot Nothing AndAlso data.Count > 0, name & " was not loaded")
+        Next
+    End Sub
+
+    Public Function Count(ByVal cacheName As String) As Integer
+        Return DirectCast(TestShell.Cached(cacheName), ICollection).Count
+    End Function
+End Module
