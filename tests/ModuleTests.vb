@@ -32,6 +32,8 @@ Public Class ModuleTests
         Assert.Same(mine, second.Service.GetUserSettings("me"))
         Assert.Same(yours, second.Service.GetUserSettings("you"))
         Assert.Null(second.Service.GetUserSettings("nobody"))
+        ' A restarted program reads them back from isolated storage.
+        Assert.Equal({True, True, False}, RestartedProgram.Run(Function(program) program.HasUserSettings("me", "you", "nobody")))
     End Sub
 
 End Class

@@ -97,6 +97,34 @@ Public Class TestShell
 End Class
 
 ''' <summary>
+''' The module in another application domain, whose caches start from isolated storage as after a
+''' restart of the program.
+''' </summary>
+Public Class RestartedProgram
+    Inherits MarshalByRefObject
+
+    Public Shared Function Run(Of T)(ByVal job As Func(Of RestartedProgram, T)) As T
+        Dim domain As AppDomain = AppDomain.CreateDomain("restart", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Try
+            Return job(DirectCast(domain.CreateInstanceAndUnwrap(GetType(RestartedProgram).Assembly.FullName, GetType(RestartedProgram).FullName), RestartedProgram))
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Function
+
+    Public Function HasUserSettings(ByVal ParamArray userIds As String()) As Boolean()
+        Dim shell As New TestShell()
+        Return userIds.Select(Function(id) shell.Service.GetUserSettings(id) IsNot Nothing).ToArray()
+    End Function
+
+    Public Function ReloadsSerializedInventory() As Boolean
+        Dim shell As New TestShell()
+        shell.Service.UpdateSerializedInventoryItem()
+        Return TypeOf TestShell.Cached("SerialInventory") Is ICollection
+    End Function
+End Class
+
+''' <summary>
 ''' Assertions on what the caches hold.
 ''' </summary>
 Public Module CacheAssert

@@ -3,6 +3,7 @@ Imports TALMEBEX.CacheConfigController.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Library.Services
 Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
 Imports TALMEBEX.CodeController.Interface.BusinessEntities
+Imports TALMEBEX.VendorManagementController.Interface.BusinessEntities
 Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -67,6 +68,38 @@ Public Class TranslatorTests
         Assert.Equal("ES", foreign.OutputLanguageCd)
         Assert.Equal(spanish.Insertdt.ToLocalTime(), foreign.LocalInsertDt)
         Assert.Equal("ok", client.cServiceMessages.Single())
+    End Sub
+
+    <Fact()> _
+    Public Sub VendorStatusCodesGoToTheServerWithTheirChangeCodes()
+        Dim service As New EntityTranslatorService()
+        service.RegisterEntityTranslator(New VendorStatusCodeTranslator())
+        service.RegisterEntityTranslator(New VendorStatusChangeCodeTranslator())
+        Dim change As New cVendorStatusChangeCode With {.ID = Guid.NewGuid(), .ChangeStatusCd = "S", .InsertDt = New Date(2026, 3, 4), .isNew = False}
+        Dim status As New cVendorStatusCode With {.ID = Guid.NewGuid(), .VendorStatusCd = "A", .StatusCodeDc = "Active", .VendorPayIn = True, .isChanged = True}
+        status.cVendorStatusChangeCodeList.Add(change)
+
+        Dim server As VendorStatusCode = service.Translate(Of VendorStatusCode)(status)
+
+        Assert.Equal(status.ID, server.ID)
+        Assert.Equal("Active", server.StatusCodeDc)
+        Assert.True(server.VendorPayIn)
+        Assert.True(server.IsChanged)
+        Dim serverChange As VendorStatusChangeCode = server.VendorStatusChangeCodeList.Single()
+        Assert.Equal("S", serverChange.ChangeStatusCd)
+        Assert.Equal(change.InsertDt, serverChange.InsertDt)
+        Assert.Empty(server.VendorStatusChangeCodeDeletedList)
+    End Sub
+
+    <Fact()> _
+    Public Sub TranslatingWithoutARegisteredTranslatorFails()
+        Dim service As New EntityTranslatorService()
+        Dim translator As New CacheConfigTranslator()
+        service.RegisterEntityTranslator(translator)
+        service.RemoveEntityTranslator(translator)
+
+        Assert.Throws(Of InvalidOperationException)(Function() service.Translate(Of cCacheConfig)(New CacheConfig()))
+        Assert.Null(service.Translate(Of cCacheConfig())(Nothing))
     End Sub
 
 End Class

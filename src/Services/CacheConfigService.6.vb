@@ -325,13 +325,12 @@ Namespace Services
 
                     Try
                         Dim CacheManagerSerializedInvByCategory As CacheManager ' get instance of CacheManager for new Inventorybycategory entity
-                        ' This is the same one-time flush-and-retry fallback as for Signature, but
-                        ' the partition flushed is "SerialIIsolated". A failure of the second
-                        ' lookup falls through to the outer retry handlers.
+                        ' This is the same one-time flush-and-retry fallback as for Signature. A
+                        ' failure of the second lookup falls through to the outer retry handlers.
                         Try
                             CacheManagerSerializedInvByCategory = CacheFactory.GetCacheManager("SerialInventory")
                         Catch iox As Exception
-                            Dim iso As New IsolatedStorageBackingStore("SerialIIsolated")
+                            Dim iso As New IsolatedStorageBackingStore("SerialInventory")
                             iso.Flush()
                             CacheManagerSerializedInvByCategory = CacheFactory.GetCacheManager("SerialInventory")
                         End Try
