@@ -42,27 +42,8 @@ Public Module Program
             dataFolder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, dataFolder)
             Dim userId As String = ConfigurationManager.AppSettings("UserId")
 
-            ' What the shell and the other modules add to the root WorkItem.
-            Dim root As New WorkItem()
-            Dim server As New ServerProxy(dataFolder)
-            root.Services.Add(Of IEntityTranslatorService)(New EntityTranslatorService())
-            root.Services.Add(Of SystemAdminProxyService.ISystemAdminProxyService)(server)
-            root.Services.Add(Of SystemAdminCSProxyService.ISystemAdminClinicService)(server)
-            root.Services.Add(Of SystemAdminVMProxyService.ISystemAdminVMProxyService)(server)
-            root.Services.Add(Of SystemAdminOPProxyService.ISystemAdminOPProxyService)(server)
-            root.Services.Add(Of SystemAdminSchedulerProxyService.ISystemAdminSchedulerProxyService)(server)
-            root.Services.Add(Of FoodManagementProxyService.IFoodManagementProxyService)(server)
-            Dim login As New LoginService(userId, Boolean.Parse(ConfigurationManager.AppSettings("DisconnectedLogin")))
-            login.SignIn(dataFolder)
-            root.Services.Add(Of LoginController.Interface.Services.ILoginService)(login)
-            root.Services.Add(Of VendorManagementController.Interface.Services.IVendorService)(New VendorService())
-            root.Services.Add(Of LAClinicCountiesController.Interface.Services.ILocalAgencyService)(New LocalAgencyService())
-            root.Services.Add(Of SystemParameterController.Interface.Services.ISystemParameterService)(New SystemParameterService())
-
-            ' The shell loads the module.
-            Dim moduleInit As ModuleInitializer = root.Items.AddNew(Of ModuleInitializer)()
-            moduleInit.AddServices()
-            moduleInit.Load()
+            Dim root As WorkItem = Start(dataFolder, userId, Boolean.Parse(ConfigurationManager.AppSettings("DisconnectedLogin")))
+            Dim server As ServerProxy = root.Services.Get(Of FoodManagementProxyService.IFoodManagementProxyService)(True)
             Dim service As ICacheConfigService = root.Services.Get(Of ICacheConfigService)(True)
 
             Dim keys As New List(Of String)(ItemKeys)
@@ -106,6 +87,35 @@ Public Module Program
             Console.Error.WriteLine(ex)
             Return 1
         End Try
+    End Function
+
+    ''' <summary>
+    ''' The shell's part: the root WorkItem with what the shell and the other modules add to it,
+    ''' the user signed in, and the module loaded.
+    ''' </summary>
+    Public Function Start(ByVal dataFolder As String, ByVal userId As String, ByVal disconnectedLogin As Boolean) As WorkItem
+        ' What the shell and the other modules add to the root WorkItem.
+        Dim root As New WorkItem()
+        Dim server As New ServerProxy(dataFolder)
+        root.Services.Add(Of IEntityTranslatorService)(New EntityTranslatorService())
+        root.Services.Add(Of SystemAdminProxyService.ISystemAdminProxyService)(server)
+        root.Services.Add(Of SystemAdminCSProxyService.ISystemAdminClinicService)(server)
+        root.Services.Add(Of SystemAdminVMProxyService.ISystemAdminVMProxyService)(server)
+        root.Services.Add(Of SystemAdminOPProxyService.ISystemAdminOPProxyService)(server)
+        root.Services.Add(Of SystemAdminSchedulerProxyService.ISystemAdminSchedulerProxyService)(server)
+        root.Services.Add(Of FoodManagementProxyService.IFoodManagementProxyService)(server)
+        Dim login As New LoginService(userId, disconnectedLogin)
+        login.SignIn(dataFolder)
+        root.Services.Add(Of LoginController.Interface.Services.ILoginService)(login)
+        root.Services.Add(Of VendorManagementController.Interface.Services.IVendorService)(New VendorService())
+        root.Services.Add(Of LAClinicCountiesController.Interface.Services.ILocalAgencyService)(New LocalAgencyService())
+        root.Services.Add(Of SystemParameterController.Interface.Services.ISystemParameterService)(New SystemParameterService())
+
+        ' The shell loads the module.
+        Dim moduleInit As ModuleInitializer = root.Items.AddNew(Of ModuleInitializer)()
+        moduleInit.AddServices()
+        moduleInit.Load()
+        Return root
     End Function
 
     ''' <summary>

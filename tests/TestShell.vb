@@ -2,29 +2,27 @@ Imports System.IO
 Imports System.Xml.Serialization
 Imports Microsoft.Practices.CompositeUI
 Imports TALMEBEX.ApplicationBlocks.Caching
-Imports TALMEBEX.CacheConfigController
 Imports TALMEBEX.CacheConfigController.Interface.Services
-Imports TALMEBEX.Infrastructure.Interface.Services
-Imports TALMEBEX.Infrastructure.Library.Services
 Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
+Imports TALMEBEX.Example
 Imports TALMEBEX.Stubs
 
 ''' <summary>
-''' Sets up the root WorkItem as the start does: the translator service, the server replacement on
-''' a data folder of the test's own (a copy of the shipped data set, which the test changes as it
-''' needs), the stand-ins, sign-in, and the module loaded.
+''' Starts the module as the program does, on a data folder of the test's own: a copy of the
+''' shipped data set, which the test changes as it needs.
 ''' </summary>
 Public Class TestShell
     Public Const UserId As String = "jdoe"
 
     Public ReadOnly DataFolder As String = Path.Combine(Path.GetTempPath(), "talmebex-" & Guid.NewGuid().ToString("N"))
-    Public ReadOnly Root As New WorkItem()
+    Public ReadOnly Root As WorkItem
     Public ReadOnly Server As ServerProxy
-    Public ReadOnly Vendors As New VendorService()
-    Private _service As ICacheConfigService
+    Public ReadOnly Vendors As VendorService
+    Public ReadOnly Service As ICacheConfigService
 
     ''' <summary>
-    ''' Empties the version store and the named caches, so every key counts as changed.
+    ''' Empties the version store and the named caches, so every key counts as changed, then starts
+    ''' as the program does.
     ''' </summary>
     Public Sub New(ByVal ParamArray cachesToFlush As String())
         Directory.CreateDirectory(Me.DataFolder)
@@ -35,36 +33,11 @@ Public Class TestShell
         For Each name As String In cachesToFlush
             CacheFactory.GetCacheManager(name).Flush()
         Next
-        Me.Server = New ServerProxy(Me.DataFolder)
-        Me.Root.Services.Add(Of IEntityTranslatorService)(New EntityTranslatorService())
-        Me.Root.Services.Add(Of SystemAdminProxyService.ISystemAdminProxyService)(Me.Server)
-        Me.Root.Services.Add(Of SystemAdminCSProxyService.ISystemAdminClinicService)(Me.Server)
-        Me.Root.Services.Add(Of SystemAdminVMProxyService.ISystemAdminVMProxyService)(Me.Server)
-        Me.Root.Services.Add(Of SystemAdminOPProxyService.ISystemAdminOPProxyService)(Me.Server)
-        Me.Root.Services.Add(Of SystemAdminSchedulerProxyService.ISystemAdminSchedulerProxyService)(Me.Server)
-        Me.Root.Services.Add(Of FoodManagementProxyService.IFoodManagementProxyService)(Me.Server)
-        Me.Root.Services.Add(Of VendorManagementController.Interface.Services.IVendorService)(Me.Vendors)
-        Me.Root.Services.Add(Of LAClinicCountiesController.Interface.Services.ILocalAgencyService)(New LocalAgencyService())
-        Me.Root.Services.Add(Of SystemParameterController.Interface.Services.ISystemParameterService)(New SystemParameterService())
+        Me.Root = Program.Start(Me.DataFolder, UserId, False)
+        Me.Server = Me.Root.Services.Get(Of SystemAdminProxyService.ISystemAdminProxyService)(True)
+        Me.Vendors = Me.Root.Services.Get(Of VendorManagementController.Interface.Services.IVendorService)(True)
+        Me.Service = Me.Root.Services.Get(Of ICacheConfigService)(True)
     End Sub
-
-    ''' <summary>
-    ''' Signs in and loads the module as the shell does, on the first use.
-    ''' </summary>
-    Public ReadOnly Property Service() As ICacheConfigService
-        Get
-            If Me._service Is Nothing Then
-                Dim login As New LoginService(UserId, False)
-                login.SignIn(Me.DataFolder)
-                Me.Root.Services.Add(Of LoginController.Interface.Services.ILoginService)(login)
-                Dim moduleInit As ModuleInitializer = Me.Root.Items.AddNew(Of ModuleInitializer)()
-                moduleInit.AddServices()
-                moduleInit.Load()
-                Me._service = Me.Root.Services.Get(Of ICacheConfigService)(True)
-            End If
-            Return Me._service
-        End Get
-    End Property
 
     ''' <summary>
     ''' Writes the data file the server replacement reads for a call.

@@ -24,9 +24,7 @@ Namespace TALMEBEX.Stubs
             Dim agencies As ClientList(Of cLocalAgency) = TryCast(CacheFactory.GetCacheManager("Agency").GetData("Data"), ClientList(Of cLocalAgency))
             If agencies IsNot Nothing Then
                 For Each agency As cLocalAgency In agencies
-                    If agency.cClinicListList IsNot Nothing Then
-                        clinics.AddRange(agency.cClinicListList)
-                    End If
+                    clinics.AddRange(agency.cClinicListList)
                 Next
             End If
             Return clinics
