@@ -4,6 +4,7 @@ Imports TALMEBEX.Infrastructure.Library.Services
 Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
 Imports TALMEBEX.CodeController.Interface.BusinessEntities
 Imports TALMEBEX.VendorManagementController.Interface.BusinessEntities
+Imports TALMEBEX.Infrastructure.Interface.Services
 Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -101,5 +102,85 @@ Public Class TranslatorTests
         Assert.Throws(Of InvalidOperationException)(Function() service.Translate(Of cCacheConfig)(New CacheConfig()))
         Assert.Null(service.Translate(Of cCacheConfig())(Nothing))
     End Sub
+
+    <Fact()> _
+    Public Sub DatasetsGoToTheServerWithTheTranslatorsSessionID()
+        Dim session As Guid = Guid.NewGuid()
+        For Each translator As IEntityTranslator In {New BloodWorkRiskValueDataSetTranslator(session), New CardReaderTextReadOnlyDatasetTranslator(session),
+                New NutritionEducationTitlesDatasetTranslator(session), New ProcessingStandardsDataSetTranslator(session),
+                New ProfileFallbackReadOnlyDatasetTranslator(session), New RiskDatasetTranslator(session), New WICAppointmentDetailsDataSetTranslator(session),
+                New VendorStatusCodeDatasetTranslator(session), New WaitlistDatasetTranslator(session), New UserDatasetTranslator(session),
+                New SerializedInvReadOnlyDatasetTranslator(session), New TimeStudyActivityTypeReadOnlyDatasetTranslator(session)}
+            Assert.Equal(session, ToService(translator, Nothing).SessionID)
+        Next
+    End Sub
+
+    <Fact()> _
+    Public Sub NewAndChangedRowsAreStampedWithTheTranslatorsStaffID()
+        Dim staff As Guid = Guid.NewGuid()
+        Dim inserter As Guid = Guid.NewGuid()
+        Dim modifier As Guid = Guid.NewGuid()
+        ' A new row gets the translator's staff as its inserter.
+        For Each translator As IEntityTranslator In {New ParticipantRiskCodePriorityTranslator(staff), New ParticipantRiskCodeTranslator(staff),
+                New ProgramTypeTranslator(staff), New SerializedInventoryCategoryTranslator(staff), New SerializedInventoryTypeTranslator(staff),
+                New TimeStudyActivityTypeTranslator(staff), New WaitListCriteriaTranslator(staff, Nothing), New AppointmentDurationTranslator(staff, Nothing),
+                New VendorPeerGroupCalcRangeTranslator(staff)}
+            Dim row As Object = NewClientEntity(translator)
+            row.isNew = True
+            row.InsertStfpID = inserter
+            Assert.Equal(staff, ToService(translator, row).InsertStfpID)
+            row.isNew = False
+            Assert.Equal(inserter, ToService(translator, row).InsertStfpID)
+        Next
+        ' A changed row gets it as its modifier; an unchanged one keeps the modifier it was read with.
+        For Each translator As IEntityTranslator In {New ParticipantRiskCodeTranslator(staff), New ProgramTypeTranslator(staff),
+                New SerializedInventoryCategoryTranslator(staff), New SerializedInventoryTypeTranslator(staff), New SystemParameterTranslator(staff),
+                New WaitListCriteriaTranslator(staff, Nothing), New AppointmentDurationTranslator(staff, Nothing), New VendorPeerGroupCalcRangeTranslator(staff),
+                New CodeTranslator(staff)}
+            Dim row As Object = NewClientEntity(translator)
+            row.InsertStfpID = inserter
+            row.ModifyStfpID = modifier
+            Assert.Equal(modifier, ToService(translator, row).ModifyStfpID)
+            row.isChanged = True
+            Assert.Equal(staff, ToService(translator, row).ModifyStfpID)
+        Next
+    End Sub
+
+    <Fact()> _
+    Public Sub EditedLocalDatesGoBackToTheServerInUTC()
+        Dim zone As String = Environment.GetEnvironmentVariable("TZ")
+        Environment.SetEnvironmentVariable("TZ", "America/New_York")
+        TimeZoneInfo.ClearCachedData()
+        Try
+            Dim saved As New Date(2026, 3, 4, 14, 0, 0, DateTimeKind.Utc)
+            Dim edited As New Date(2026, 3, 5, 9, 0, 0)
+            For Each translator As IEntityTranslator In {New DetailProductReadOnlyTranslator(), New FoodRuleForProfileTranslator(), New WaitListCriteriaTranslator()}
+                Dim row As Object = NewClientEntity(translator)
+                row.EffectiveDtAsSaved = saved
+                row.EffectiveDt = saved.ToLocalTime()
+                row.EndDtAsSaved = saved
+                row.EndDt = edited
+                Dim sent As Object = ToService(translator, row)
+                Assert.Equal(saved, CDate(sent.EffectiveDt))
+                Assert.Equal(New Date(2026, 3, 5, 14, 0, 0), CDate(sent.EndDt))
+            Next
+        Finally
+            Environment.SetEnvironmentVariable("TZ", zone)
+            TimeZoneInfo.ClearCachedData()
+        End Try
+    End Sub
+
+    Private Shared Function NewClientEntity(ByVal translator As IEntityTranslator) As Object
+        Return Activator.CreateInstance(translator.GetType().BaseType.GetGenericArguments()(0))
+    End Function
+
+    ''' <summary>
+    ''' The service entity the translator makes of a client entity, or of a new one when none is given.
+    ''' </summary>
+    Private Shared Function ToService(ByVal translator As IEntityTranslator, ByVal entity As Object) As Object
+        Dim service As New EntityTranslatorService()
+        service.RegisterEntityTranslator(translator)
+        Return translator.Translate(service, translator.GetType().BaseType.GetGenericArguments()(1), If(entity, NewClientEntity(translator)))
+    End Function
 
 End Class

@@ -33,7 +33,7 @@ Namespace EntityTranslators
         Protected Overrides Function BusinessToService(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As BusinessEntities.cWICAppointmentDetailsDataSetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.WICAppointmentDetailsDataSetEntity
 
             Dim retDataset = New WICAppointmentDetailsDataSetEntity
-            retDataset.SessionID = New System.Guid
+            retDataset.SessionID = Me.SessionID
             ' Both lists must be non-null, because ToArray is called on each.
             retDataset.AppointmentDurationList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.AppointmentDuration())(value.cAppointmentDurationList.ToArray)
             retDataset.AppointmentDurationDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.AppointmentDuration())(value.cAppointmentDurationDeletedList.ToArray)
@@ -104,7 +104,7 @@ Namespace EntityTranslators
             retSrv.ShortName = value.ShortName
             retSrv.ExpectedDurationCd = value.ExpectedDurationCd
             If value.isNew Then
-                retSrv.InsertStfpID = value.InsertStfpID
+                retSrv.InsertStfpID = Me.StfpID
             Else
                 retSrv.InsertStfpID = value.InsertStfpID
             End If
@@ -116,7 +116,7 @@ Namespace EntityTranslators
                 retSrv.InsertDt = value.InsertDt
             End If
             If value.isChanged Or value.isNew Then
-                retSrv.ModifyStfpID = value.ModifyStfpID
+                retSrv.ModifyStfpID = Me.StfpID
             Else
                 retSrv.ModifyStfpID = value.ModifyStfpID
             End If

@@ -45,7 +45,7 @@ Public Class BloodWorkRiskValueDataSetTranslator
         Dim returnEntity As New BusinessObjects.BloodWorkRiskValueDataSetEntity
 
         'Assign Session ID to Dataset
-        returnEntity.SessionID = Nothing
+        returnEntity.SessionID = Me.SessionID
 
         'Translate cBloodRiskValue objects to BloodRiskValue objects.
         returnEntity.BloodRiskValueList = service.Translate(Of BusinessObjects.BloodRiskValue())(value.cBloodRiskValueList.ToArray)

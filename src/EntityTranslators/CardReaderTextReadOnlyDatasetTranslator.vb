@@ -46,7 +46,7 @@ Public Class CardReaderTextReadOnlyDatasetTranslator
         Dim returnEntity As New BusinessObjects.CardReaderTextReadOnlyDatasetEntity
 
         'Assign Session ID to Dataset
-        returnEntity.SessionID = Nothing
+        returnEntity.SessionID = Me.SessionID
 
         'Translate cCardReaderTextReadOnly objects to CardReaderTextReadOnly objects.
         returnEntity.CardReaderTextReadOnlyList = service.Translate(Of BusinessObjects.CardReaderTextReadOnly())(value.cCardReaderTextReadOnlyList.ToArray)

@@ -50,16 +50,16 @@ Namespace EntityTranslators
             newCode.InsertDt = value.InsertDt
 
             If value.isChanged Then
-                newCode.ModifyStfpID = value.ModifyStfpID
+                newCode.ModifyStfpID = Me.StfpID
             Else
                 newCode.ModifyStfpID = value.ModifyStfpID
             End If
 
-            ' When the client marks the code changed, ModifyDt is set to Date.Now, the local clock
+            ' When the client marks the code changed, ModifyDt is set to Date.UtcNow, the UTC clock
             ' at translation time, instead of the client's value. Otherwise the value read from
             ' the service is sent back unchanged.
             If value.isChanged Then
-                newCode.ModifyDt = Date.Now
+                newCode.ModifyDt = Date.UtcNow
             Else
                 newCode.ModifyDt = value.ModifyDt
             End If

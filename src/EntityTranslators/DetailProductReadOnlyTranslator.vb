@@ -65,18 +65,18 @@ Namespace EntityTranslators
             obj.TypeCd = value.TypeCd
             ' EffectiveDtAsSaved is the raw value from the service and EffectiveDt its local form.
             ' If the local form is unchanged, the raw value goes back untouched; otherwise the
-            ' edited value is sent as it stands. For example, at an offset of -5 hours a saved
-            ' 14:00 shows as 09:00, and an unedited 09:00 sends 14:00 back.
+            ' edited value is sent converted back to UTC. For example, at an offset of -5 hours a
+            ' saved 14:00 shows as 09:00, and an unedited 09:00 sends 14:00 back.
             If value.EffectiveDtAsSaved.ToLocalTime.Equals(value.EffectiveDt) Then
                 obj.EffectiveDt = value.EffectiveDtAsSaved
             Else
-                obj.EffectiveDt = value.EffectiveDt
+                obj.EffectiveDt = value.EffectiveDt.ToUniversalTime
             End If
             ' EndDt follows the same rule as EffectiveDt.
             If value.EndDtAsSaved.ToLocalTime.Equals(value.EndDt) Then
                 obj.EndDt = value.EndDtAsSaved
             Else
-                obj.EndDt = value.EndDt
+                obj.EndDt = value.EndDt.ToUniversalTime
             End If
             obj.SentIn = value.SentIn
             ' When both sent times have values, the same rule applies. If only one has a value,
@@ -86,10 +86,10 @@ Namespace EntityTranslators
                 If value.SentDtTmAsSaved.Value.ToLocalTime.Equals(value.SentDtTm.Value) Then
                     obj.SentDtTm = value.SentDtTmAsSaved
                 Else
-                    obj.SentDtTm = value.SentDtTm
+                    obj.SentDtTm = value.SentDtTm.Value.ToUniversalTime
                 End If
             ElseIf (value.SentDtTm.HasValue OrElse value.SentDtTmAsSaved.HasValue) Then
-                obj.SentDtTm = value.SentDtTm
+                obj.SentDtTm = value.SentDtTm?.ToUniversalTime
             End If
 
             obj.Man_ID = value.Man_ID

@@ -72,13 +72,13 @@ Namespace EntityTranslators
             to_FoodRuleForProfile.FoodRuleID = value.FoodRuleID
 
             ' An unchanged date goes back as the exact value the service sent, and only an edited
-            ' one goes back as local time. Example at UTC-5: saved 03:00 UTC is shown as 22:00 the
-            ' day before; if it is still 22:00, the 03:00 UTC value is returned. DateTime.Equals
-            ' compares ticks only, not Kind.
+            ' one is converted from local time back to UTC. Example at UTC-5: saved 03:00 UTC is
+            ' shown as 22:00 the day before; if it is still 22:00, the 03:00 UTC value is returned.
+            ' DateTime.Equals compares ticks only, not Kind.
             If (value.EffectiveDtAsSaved.ToLocalTime.Equals(value.EffectiveDt)) Then
                 to_FoodRuleForProfile.EffectiveDt = value.EffectiveDtAsSaved
             Else
-                to_FoodRuleForProfile.EffectiveDt = value.EffectiveDt
+                to_FoodRuleForProfile.EffectiveDt = value.EffectiveDt.ToUniversalTime
 
             End If
 
@@ -86,7 +86,7 @@ Namespace EntityTranslators
             If (value.EndDtAsSaved.ToLocalTime.Equals(value.EndDt)) Then
                 to_FoodRuleForProfile.EndDt = value.EndDtAsSaved
             Else
-                to_FoodRuleForProfile.EndDt = value.EndDt
+                to_FoodRuleForProfile.EndDt = value.EndDt.ToUniversalTime
             End If
             ' ToArray needs both lists to be non-null. Deleted items are sent in their own list,
             ' apart from the current ones.

@@ -31,7 +31,7 @@ Namespace EntityTranslators
         Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As TALMEBEX.NutritionClassTitlesController.Interface.BusinessEntities.cNutritionEducationTitlesDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.NutritionEducationTitlesDatasetEntity
             ' Each list is converted element by element through the translator service. Both
             ' client lists must be non-Nothing for ToArray to succeed.
-            Return New NutritionEducationTitlesDatasetEntity With {.SessionID = New Guid, _
+            Return New NutritionEducationTitlesDatasetEntity With {.SessionID = Me.SessionID, _
                                                                     .NutritionEdClassList = service.Translate(Of NutritionEdClass())(value.cNutritionEdClassList.ToArray), _
                                                                     .NutritionEdClassDeletedList = service.Translate(Of NutritionEdClass())(value.cNutritionEdClassDeletedList.ToArray)}
         End Function

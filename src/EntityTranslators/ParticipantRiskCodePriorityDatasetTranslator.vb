@@ -40,7 +40,7 @@ Public Class ParticipantRiskCodePriorityTranslator
                                         }
 
         If value.isNew Then
-            result.InsertStfpID = value.InsertStfpID
+            result.InsertStfpID = Me.StfpID
         Else
             result.InsertStfpID = value.InsertStfpID
         End If
@@ -119,7 +119,7 @@ Public Class ParticipantRiskCodeTranslator
                                         }
 
         If value.isNew Then
-            result.InsertStfpID = value.InsertStfpID
+            result.InsertStfpID = Me.StfpID
         Else
             result.InsertStfpID = value.InsertStfpID
         End If
@@ -132,7 +132,7 @@ Public Class ParticipantRiskCodeTranslator
         End If
 
         If value.isChanged Or value.isNew Then
-            result.ModifyStfpID = value.InsertStfpID
+            result.ModifyStfpID = Me.StfpID
         Else
             result.ModifyStfpID = value.ModifyStfpID
         End If
@@ -238,7 +238,7 @@ Public Class RiskDatasetTranslator
         ' Translating each code also translates its priority children, as set out in
         ' ParticipantRiskCodeTranslator.
         Return New RiskDatasetEntity() _
-        With {.SessionID = Nothing, _
+        With {.SessionID = Me.SessionID, _
         .ParticipantRiskCodeList = service.Translate(Of ParticipantRiskCode())(value.cParticipantRiskCodeList.ToArray), _
         .ParticipantRiskCodeDeletedList = service.Translate(Of ParticipantRiskCode())(value.cParticipantRiskCodeDeletedList.ToArray)}
     End Function

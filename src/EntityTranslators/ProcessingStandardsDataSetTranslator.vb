@@ -50,7 +50,7 @@ Public Class ProcessingStandardsDataSetTranslator
       ' type throws InvalidCastException, and a Nothing list throws NullReferenceException at
       ' ToArray.
       Dim dse As ProcessingStandardsDataSetEntity = New ProcessingStandardsDataSetEntity With { _
-                                                                            .SessionID = Nothing, _
+                                                                            .SessionID = Me.SessionID, _
                                                                             .ProcessingStandardList = service.Translate(Of ProcessingStandard())(CType(value.cProcessingStandardList, List(Of cProcessingStandard)).ToArray()), _
                                                                             .ProcessingStandardDeletedList = service.Translate(Of ProcessingStandard())(CType(value.cProcessingStandardDeletedList, List(Of cProcessingStandard)).ToArray()) _
                                                                             }

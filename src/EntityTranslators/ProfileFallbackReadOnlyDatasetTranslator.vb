@@ -49,7 +49,7 @@ Public Class ProfileFallbackReadOnlyDatasetTranslator
       ' Both client lists must be List(Of cProfileFallbackReadOnly), otherwise CType throws
       ' InvalidCastException. A Nothing list throws NullReferenceException at ToArray.
       Dim dse As ProfileFallbackReadOnlyDatasetEntity = New ProfileFallbackReadOnlyDatasetEntity With { _
-                                                                            .SessionID = Nothing, _
+                                                                            .SessionID = Me.SessionID, _
                                                                             .ProfileFallbackReadOnlyList = service.Translate(Of ProfileFallbackReadOnly())(CType(value.cProfileFallbackReadOnlyList, List(Of cProfileFallbackReadOnly)).ToArray()), _
                                                                             .ProfileFallbackReadOnlyDeletedList = service.Translate(Of ProfileFallbackReadOnly())(CType(value.cProfileFallbackReadOnlyDeletedList, List(Of cProfileFallbackReadOnly)).ToArray()) _
                                                                             }

@@ -34,10 +34,10 @@ Namespace EntityTranslators
             Translated.DisplaySeqNr = value.DisplaySeqNr
             Translated.Status = value.Status
 
-            ' The insert and modify staff IDs are passed through as the entity holds them in every
-            ' case. StfpID is never used to fill them.
+            ' A new record is stamped with StfpID as its inserting staff, and a new or changed one
+            ' as its modifying staff. Otherwise the staff IDs pass through as the entity holds them.
             If value.isNew = True Then
-                Translated.InsertStfpID = value.InsertStfpID
+                Translated.InsertStfpID = Me.StfpID
             Else
                 Translated.InsertStfpID = value.InsertStfpID
             End If
@@ -51,7 +51,7 @@ Namespace EntityTranslators
             End If
 
             If value.isChanged = True Or value.isNew = True Then
-                Translated.ModifyStfpID = value.ModifyStfpID
+                Translated.ModifyStfpID = Me.StfpID
             Else
                 Translated.ModifyStfpID = value.ModifyStfpID
             End If

@@ -67,7 +67,7 @@ Namespace EntityTranslators
             service_entity.Status = value.Status
 
             If value.isNew Then
-                service_entity.InsertStfpID = value.InsertStfpID
+                service_entity.InsertStfpID = Me.StfpID
             Else
                 service_entity.InsertStfpID = value.InsertStfpID
             End If
@@ -82,7 +82,7 @@ Namespace EntityTranslators
             End If
 
             If value.isChanged Or value.isNew Then
-                service_entity.ModifyStfpID = value.ModifyStfpID
+                service_entity.ModifyStfpID = Me.StfpID
             Else
                 service_entity.ModifyStfpID = value.ModifyStfpID
             End If

@@ -58,7 +58,7 @@ Namespace EntityTranslators
             returnValue.DisplaySeqNr = value.DisplaySeqNr
             returnValue.Status = value.Status
             If value.isNew Then
-                returnValue.InsertStfpID = value.InsertStfpID
+                returnValue.InsertStfpID = Me.StfpID
             Else
                 returnValue.InsertStfpID = value.InsertStfpID
             End If
@@ -70,7 +70,7 @@ Namespace EntityTranslators
                 returnValue.InsertDt = value.InsertDt
             End If
             If value.isChanged Or value.isNew Then
-                returnValue.ModifyStfpID = value.ModifyStfpID
+                returnValue.ModifyStfpID = Me.StfpID
             Else
                 returnValue.ModifyStfpID = value.ModifyStfpID
             End If
@@ -165,7 +165,7 @@ Namespace EntityTranslators
 
 
             Dim returnValue As New SerializedInvReadOnlyDatasetEntity
-            returnValue.SessionID = CType(Nothing, System.Guid) 'value.empty this might require more logic if defaults are not set from client
+            returnValue.SessionID = Me.SessionID
             ' Both client lists must be set, because ToArray on a Nothing list throws
             ' NullReferenceException.
             returnValue.SerializedInventoryCategoryReadOnlyList = service.Translate(Of SerializedInventoryCategoryReadOnly())(CType(value.cSerializedInventoryCategoryReadOnlyList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cSerializedInventoryCategoryReadOnly)).ToArray()) 'Translations by ------ Translator

@@ -58,15 +58,15 @@ Namespace EntityTranslators
             systemParameter.InsertStfpID = value.InsertStfpID
             systemParameter.InsertDt = value.InsertDt
             If value.isChanged Then
-                systemParameter.ModifyStfpID = value.ModifyStfpID
+                systemParameter.ModifyStfpID = Me.StfpID
             Else
                 systemParameter.ModifyStfpID = value.ModifyStfpID
             End If
 
-            ' A changed record gets the local clock time (DateTime.Now) as ModifyDt, replacing
+            ' A changed record gets the UTC clock time (DateTime.UtcNow) as ModifyDt, replacing
             ' whatever the entity held. An unchanged record keeps its stored ModifyDt.
             If value.isChanged Then
-                systemParameter.ModifyDt = DateTime.Now
+                systemParameter.ModifyDt = DateTime.UtcNow
             Else
                 systemParameter.ModifyDt = value.ModifyDt
             End If

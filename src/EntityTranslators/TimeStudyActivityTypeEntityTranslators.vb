@@ -48,7 +48,7 @@ Namespace EntityTranslators
 
 
             Dim returnValue As New TimeStudyActivityTypeReadOnlyDatasetEntity
-            returnValue.SessionID = CType(Nothing, System.Guid) 'value.empty this might require more logic if defaults are not set from client
+            returnValue.SessionID = Me.SessionID
             returnValue.TimeStudyActivityTypeReadOnlyList = service.Translate(Of TimeStudyActivityTypeReadOnly())(CType(value.cTimeStudyActivityTypeReadOnlyList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cTimeStudyActivityTypeReadOnly)).ToArray()) 'Translations by ------ Translator
             returnValue.TimeStudyActivityTypeReadOnlyDeletedList = service.Translate(Of TimeStudyActivityTypeReadOnly())(CType(value.cTimeStudyActivityTypeReadOnlyDeletedList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cTimeStudyActivityTypeReadOnly)).ToArray()) 'Translations by ------ Translator
 
@@ -203,7 +203,7 @@ Namespace EntityTranslators
             returnValue.LongDescription = value.LongDescription
             returnValue.Status = value.Status
             If value.isNew Then
-                returnValue.InsertStfpID = value.InsertStfpID
+                returnValue.InsertStfpID = Me.StfpID
             Else
                 returnValue.InsertStfpID = value.InsertStfpID
             End If

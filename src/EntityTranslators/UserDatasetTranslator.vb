@@ -49,7 +49,7 @@ Namespace EntityTranslators
             Dim result As New objTalmebexSvcBO.UserDatasetEntity()
 
             ' Initialize required result property: SessionID
-            result.SessionID = New System.Guid
+            result.SessionID = Me.SessionID
             ' Copy result property: StaffPersonList
             result.StaffPersonList = service.Translate(Of objTalmebexSvcBO.StaffPerson())(value.cStaffPersonList.ToArray())
 

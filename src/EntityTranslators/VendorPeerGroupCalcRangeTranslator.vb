@@ -45,7 +45,7 @@ Namespace EntityTranslators
                 .PG_ID = value.PG_ID
 
                 If value.isNew Then
-                    .InsertStfpID = value.InsertStfpID
+                    .InsertStfpID = Me.StfpID
                 Else
                     .InsertStfpID = value.InsertStfpID
                 End If
@@ -59,7 +59,7 @@ Namespace EntityTranslators
                 End If
 
                 If value.isChanged Or value.isNew Then
-                    .ModifyStfpID = value.ModifyStfpID
+                    .ModifyStfpID = Me.StfpID
                 Else
                     .ModifyStfpID = value.ModifyStfpID
                 End If

@@ -48,7 +48,7 @@ Namespace EntityTranslators
 
       ' Both client lists must be set, because calling ToArray on Nothing throws. Each element
       ' goes through service.Translate rather than being mapped here.
-      Return New VendorStatusCodeDatasetEntity With {.SessionID = Nothing, .VendorStatusCodeList = service.Translate(Of VendorStatusCode())(value.cVendorStatusCodeList.ToArray),
+      Return New VendorStatusCodeDatasetEntity With {.SessionID = Me.SessionID, .VendorStatusCodeList = service.Translate(Of VendorStatusCode())(value.cVendorStatusCodeList.ToArray),
               .VendorStatusCodeDeletedList = service.Translate(Of VendorStatusCode())(value.cVendorStatusCodeDeletedList.ToArray)}
 
     End Function

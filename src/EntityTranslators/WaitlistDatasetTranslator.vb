@@ -67,7 +67,7 @@ Namespace EntityTranslators
             retSrv.Priority6In = value.Priority6In
             retSrv.Priority7In = value.Priority7In
             If value.isNew Then
-                retSrv.InsertStfpID = value.InsertStfpID
+                retSrv.InsertStfpID = Me.StfpID
             Else
                 retSrv.InsertStfpID = value.InsertStfpID
             End If
@@ -81,7 +81,7 @@ Namespace EntityTranslators
             ' New or changed rows get a fresh modifier and ModifyDt. Untouched rows pass their
             ' stored audit values through.
             If value.isChanged Or value.isNew Then
-                retSrv.ModifyStfpID = value.InsertStfpID
+                retSrv.ModifyStfpID = Me.StfpID
             Else
                 retSrv.ModifyStfpID = value.ModifyStfpID
             End If
@@ -97,17 +97,17 @@ Namespace EntityTranslators
             ' RecordedDtAsSaved. If converting the saved value to local still gives the displayed
             ' value, the saved value is sent as is. For example, 14:00 UTC is shown as 09:00 at
             ' UTC-5. If the field still reads 09:00, the original 14:00 UTC value goes back. Any
-            ' edit sends the edited local value instead.
+            ' edit sends the edited local value converted back to UTC instead.
             If value.RecordedDtAsSaved.ToLocalTime.Equals(value.RecordedDt) Then
                 retSrv.RecordedDt = value.RecordedDtAsSaved
             Else
-                retSrv.RecordedDt = value.RecordedDt
+                retSrv.RecordedDt = value.RecordedDt.ToUniversalTime
             End If
 
             If value.EffectiveDtAsSaved.ToLocalTime.Equals(value.EffectiveDt) Then
                 retSrv.EffectiveDt = value.EffectiveDtAsSaved
             Else
-                retSrv.EffectiveDt = value.EffectiveDt
+                retSrv.EffectiveDt = value.EffectiveDt.ToUniversalTime
             End If
 
 
@@ -118,7 +118,7 @@ Namespace EntityTranslators
                (Not value.EndDt.HasValue AndAlso Not value.EndDtAsSaved.HasValue) Then
                 retSrv.EndDt = value.EndDtAsSaved
             Else
-                retSrv.EndDt = value.EndDt
+                retSrv.EndDt = value.EndDt?.ToUniversalTime
             End If
 
 
@@ -268,7 +268,7 @@ Namespace EntityTranslators
         Protected Overrides Function BusinessToService(ByVal service As Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As WaitListController.Interface.BusinessEntities.cWaitlistDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.WaitlistDatasetEntity
 
             Dim retDataset = New WaitlistDatasetEntity
-            retDataset.SessionID = New System.Guid
+            retDataset.SessionID = Me.SessionID
             ' The current list and the deleted list are both sent. Neither may be Nothing, because
             ' ToArray is called on each.
             retDataset.WaitListCriteriaList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.WaitListCriteria())(value.cWaitListCriteriaList.ToArray)
