@@ -1,3 +1,5 @@
+Imports System.Collections.Concurrent
+Imports System.Threading
 Imports TALMEBEX.ApplicationBlocks.Caching
 Imports TALMEBEX.LoginController.Interface.BusinessEntities
 Imports Xunit
@@ -82,6 +84,37 @@ Public Class CacheJobTests
 
         CacheAssert.Loaded("FMNP")
         Assert.Null(TestShell.Cached("FMSessionValidState"))
+    End Sub
+
+    <Fact()> _
+    Public Sub ASessionStateChangeIsStoredEvenWhenItsFlushFinishesLast()
+        Dim shell As New TestShell()
+        Dim jobs As New Dictionary(Of String, Action) From {
+            {"NutritionSessionValidState", AddressOf shell.Service.GetCSCache},
+            {"FMSessionValidState", AddressOf shell.Service.GetFMCache},
+            {"VMSessionValidState", AddressOf shell.Service.GetVMCache}}
+
+        For Each job As KeyValuePair(Of String, Action) In jobs
+            ' A stored legacy version store is read into a copy, so only a save replaces it.
+            CacheFactory.GetCacheManager("Versions").Add("Data", New Dictionary(Of String, Short))
+            shell.Configs(1, job.Key)
+            ' Holding the key's lock keeps the session state flush running after the other loads.
+            Dim held As New ManualResetEventSlim()
+            Dim holder As New Thread(Sub()
+                                         SyncLock String.Intern(job.Key)
+                                             held.Set()
+                                             Thread.Sleep(1000)
+                                         End SyncLock
+                                     End Sub)
+            holder.Start()
+            held.Wait()
+
+            job.Value.Invoke()
+
+            Dim versions = TryCast(TestShell.Cached("Versions"), ConcurrentDictionary(Of String, Short))
+            Assert.True(versions IsNot Nothing AndAlso versions.ContainsKey(job.Key), job.Key & " change was not stored")
+            holder.Join()
+        Next
     End Sub
 
     <Fact()> _

@@ -69,7 +69,7 @@ Public Class RuleTests
     Public Sub PasswordParametersAreSplitOutOfTheSystemParameters()
         Dim shell As New TestShell("PasswordParams")
         Dim parameters As New Dictionary(Of String, Integer)
-        For Each pairMax As Decimal? In {20D, Nothing}
+        For Each pairMax As Decimal? In New Decimal?() {20D, Nothing}
             shell.Write("GetSystemParmeters", New SystemParametersEntity With {.SystemParameterList = {
                 New SystemParameter With {.Name = "System.PasswordMinimumNumberofUpperCharacters", .IntegerValue = 2},
                 New SystemParameter With {.Name = "System.PasswordNumberofDaysBeforeExpires"},
@@ -82,7 +82,7 @@ Public Class RuleTests
             Assert.Equal(2, parameters("System.PasswordMinimumNumberofUpperCharacters"))
             Assert.Equal(0, parameters("System.PasswordNumberofDaysBeforeExpires"))
             Assert.Equal(8, parameters("System.PasswordMinimumNumberofCharacters"))
-            Assert.Equal(If(pairMax, 8), parameters("System.PasswordMaximumNumberofCharacters"))
+            Assert.Equal(If(pairMax, 0), parameters("System.PasswordMaximumNumberofCharacters"))
             Assert.Equal(4, parameters.Count)
         Next
     End Sub

@@ -138,59 +138,62 @@ Namespace Services
 
                 _translatorService.RegisterEntityTranslator(InvalidDetailProductReadOnlyTranslator)
 
-                'get WIC Meta Data list
-                Dim foodRuleServerEntity As FoodRulesReadOnlyDatasetEntity = _foodManagementProxyService.GetFoodRulesReadOnly(suppressRelogin)
+                Try
+                    'get WIC Meta Data list
+                    Dim foodRuleServerEntity As FoodRulesReadOnlyDatasetEntity = _foodManagementProxyService.GetFoodRulesReadOnly(suppressRelogin)
 
-                'convert to foodRuleRODatasetEntity
-                foodRuleLastUpdated = _translatorService.Translate(Of cFoodRulesReadOnlyDatasetEntity)(foodRuleServerEntity)
+                    'convert to foodRuleRODatasetEntity
+                    foodRuleLastUpdated = _translatorService.Translate(Of cFoodRulesReadOnlyDatasetEntity)(foodRuleServerEntity)
+                Finally
+                    ' The translators are removed right after the single Translate call, even
+                    ' when the fetch or the translation throws, so the service holds them only
+                    ' for this fetch.
+                    _translatorService.RemoveEntityTranslator(profileTranslator)
 
-                ' The translators are removed right after the single Translate call, so the
-                ' service holds them only for this fetch.
-                _translatorService.RemoveEntityTranslator(profileTranslator)
+                    _translatorService.RemoveEntityTranslator(detailProductReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(detailProductReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(FIRebateRateROTranslator)
 
-                _translatorService.RemoveEntityTranslator(FIRebateRateROTranslator)
+                    _translatorService.RemoveEntityTranslator(FoodCategoryReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(FoodCategoryReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(FoodInFoodRuleTranslator)
 
-                _translatorService.RemoveEntityTranslator(FoodInFoodRuleTranslator)
+                    _translatorService.RemoveEntityTranslator(FoodInModelTranslator)
 
-                _translatorService.RemoveEntityTranslator(FoodInModelTranslator)
+                    _translatorService.RemoveEntityTranslator(FoodRuleForProfileTranslator)
 
-                _translatorService.RemoveEntityTranslator(FoodRuleForProfileTranslator)
+                    _translatorService.RemoveEntityTranslator(FoodRuleReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(FoodRuleReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(FoodRulesReadOnlyDatasetTranslator)
 
-                _translatorService.RemoveEntityTranslator(FoodRulesReadOnlyDatasetTranslator)
+                    _translatorService.RemoveEntityTranslator(FRPPReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(FRPPReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(FRProdReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(FRProdReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(ModelForProfileTranslator)
 
-                _translatorService.RemoveEntityTranslator(ModelForProfileTranslator)
+                    _translatorService.RemoveEntityTranslator(MPContainerReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(MPContainerReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(MRxPPReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(MRxPPReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(MRxReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(MRxReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(PProfileReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(PProfileReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(FoodChangeTranslator)
 
-                _translatorService.RemoveEntityTranslator(FoodChangeTranslator)
+                    _translatorService.RemoveEntityTranslator(ProdContainerReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(ProdContainerReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(ProductReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(ProductReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(UPCRebateRateROTranslator)
 
-                _translatorService.RemoveEntityTranslator(UPCRebateRateROTranslator)
+                    _translatorService.RemoveEntityTranslator(detailProductPeerGroupReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(detailProductPeerGroupReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(WICFormulaLevelReadOnlyTranslator)
 
-                _translatorService.RemoveEntityTranslator(WICFormulaLevelReadOnlyTranslator)
-
-                _translatorService.RemoveEntityTranslator(InvalidDetailProductReadOnlyTranslator)
+                    _translatorService.RemoveEntityTranslator(InvalidDetailProductReadOnlyTranslator)
+                End Try
 
                 ' Only storage errors are retried. An IsolatedStorageException or IOException
                 ' increments failCount and waits 2 s, and once failCount exceeds 5 it is rethrown.

@@ -297,9 +297,8 @@ Namespace Services
                     'Unregister Translators
                     _translatorService.RemoveEntityTranslator(listManagementTranslator)
                     _translatorService.RemoveEntityTranslator(codeTypeTranslator)
-                    'to see new foreign language codes we need to register class translator
-                    _translatorService.RegisterEntityTranslator(codeTranslator)
-                    _translatorService.RegisterEntityTranslator(codeEnglishTranslator)
+                    _translatorService.RemoveEntityTranslator(codeTranslator)
+                    _translatorService.RemoveEntityTranslator(codeEnglishTranslator)
 
                     Dim errorCount As Byte = 0
                     Dim goAhead As Boolean = True

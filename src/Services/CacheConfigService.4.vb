@@ -154,10 +154,9 @@ Namespace Services
                                     htParams.Add("System.PasswordMinimumNumberofCharacters", pairValue)
                                 End If
 
-                                ' When PairMax has no value, pairValue still holds the minimum, so
-                                ' the stored maximum equals the minimum. For example, PairMin 8
-                                ' and PairMax 20 store 8 and 20, while PairMin 8 with no PairMax
-                                ' stores 8 for both keys.
+                                ' For example, PairMin 8 and PairMax 20 store 8 and 20, while
+                                ' PairMin 8 with no PairMax stores 8 and 0.
+                                pairValue = 0
                                 If config.PairMax.HasValue Then
                                     pairValue = Convert.ToInt32(config.PairMax.Value)
                                 End If

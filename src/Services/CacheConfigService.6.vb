@@ -35,13 +35,14 @@ Namespace Services
 
                 ' The service call and translation run once, before the retry loop. Retries repeat
                 ' only the local cache write, never the fetch.
-                dataEntity = _translatorService.Translate(Of SignaturePadPromptController.Interface.BusinessEntities.cSignaturePadPromptReadonlyDatasetEntity)(_systemAdminCSProxyService.GetSignaturePadPrompts(suppressrelogin))
-                '' We should badly come up with a way to ensure all locally used translators are removed before their scope is dead. 
-                ''This must be a bug in the current managed entitytranlator service
-                _translatorService.RemoveEntityTranslator(signaturePadPromptTranslator)
-                ' If the proxy call or Translate throws, these Remove calls are not reached and
-                ' the translators stay registered on the shared service.
-                _translatorService.RemoveEntityTranslator(tranlator)
+                Try
+                    dataEntity = _translatorService.Translate(Of SignaturePadPromptController.Interface.BusinessEntities.cSignaturePadPromptReadonlyDatasetEntity)(_systemAdminCSProxyService.GetSignaturePadPrompts(suppressrelogin))
+                Finally
+                    ' The translators leave the shared service even when the proxy call or
+                    ' Translate throws.
+                    _translatorService.RemoveEntityTranslator(signaturePadPromptTranslator)
+                    _translatorService.RemoveEntityTranslator(tranlator)
+                End Try
 
                 ' The counter is local, so every refresh starts with a full retry budget.
                 Dim retryCount As Byte = 0

@@ -53,9 +53,13 @@ Partial Public Class CacheConfigService
                 ' The two translators are registered on the shared translator service only around
                 ' this one Translate call. The list comes from the server before any local write
                 ' is tried.
-                Dim adminUtilityDatasetEntity As cAdminUtilityDatasetEntity = _translatorService.Translate(Of cAdminUtilityDatasetEntity)(_systemAdminProxyService.GetAllStates())
-                _translatorService.RemoveEntityTranslator(translator)
-                _translatorService.RemoveEntityTranslator(translator1)
+                Dim adminUtilityDatasetEntity As cAdminUtilityDatasetEntity
+                Try
+                    adminUtilityDatasetEntity = _translatorService.Translate(Of cAdminUtilityDatasetEntity)(_systemAdminProxyService.GetAllStates())
+                Finally
+                    _translatorService.RemoveEntityTranslator(translator)
+                    _translatorService.RemoveEntityTranslator(translator1)
+                End Try
                 ' Only IsolatedStorageException and IOException are retried, with a 2 s pause each
                 ' time. The rethrow comes once retryCount exceeds NumericConstants.Five, which
                 ' gives Five + 2 attempts and Five + 1 pauses in all. Any other exception leaves
@@ -257,9 +261,9 @@ Partial Public Class CacheConfigService
 
             Dim nutritionSessionValidState As Task(Of Boolean) = Task(Of Boolean).Factory.StartNew(Function() _
                                                                                                           ClearCache(configList, versions, "NutritionSessionValidState"))
-            nutritionSessionValidState.ContinueWith(Sub(t)
-                                                        getNutritionSessionValidStateTask = t.Result
-                                                    End Sub)
+            Dim sessionStateContinuation As Task = nutritionSessionValidState.ContinueWith(Sub(t)
+                                                                                               getNutritionSessionValidStateTask = t.Result
+                                                                                           End Sub)
             Dim tasks As New List(Of Task(Of Boolean))()
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "FirstNames")))
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "LastNames")))
@@ -290,6 +294,7 @@ Partial Public Class CacheConfigService
             ' WaitAll returns only after every listed task has finished. A failure in any of them
             ' comes out as one AggregateException after all have run.
             Task.WaitAll(tasks.ToArray())
+            sessionStateContinuation.Wait()
             ' All loads are already done, so leaving at the first True only sets the flag; no
             ' reload is skipped.
             For Each cacheTask As Task(Of Boolean) In tasks
@@ -388,14 +393,15 @@ Partial Public Class CacheConfigService
 
             Dim fmSessionValidState As Task(Of Boolean) = Task(Of Boolean).Factory.StartNew(Function() _
                                                                                                    ClearCache(configList, versions, "FMSessionValidState"))
-            fmSessionValidState.ContinueWith(Sub(t)
-                                                 invalidSessionChange = t.Result
-                                             End Sub)
+            Dim sessionStateContinuation As Task = fmSessionValidState.ContinueWith(Sub(t)
+                                                                                        invalidSessionChange = t.Result
+                                                                                    End Sub)
             Dim tasks As New List(Of Task(Of Boolean))()
             ' Only one task is in this list, so the loop below just copies its result.
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetFMGrowingSeason(configList, versions)))
 
             Task.WaitAll(tasks.ToArray())
+            sessionStateContinuation.Wait()
 
             For Each cacheTask As Task(Of Boolean) In tasks
                 cacheChanged = cacheTask.Result
@@ -459,9 +465,9 @@ Partial Public Class CacheConfigService
 
             Dim vmSessionValidState As Task(Of Boolean) = Task(Of Boolean).Factory.StartNew(Function() _
                                                                                                    ClearCache(configList, versions, "VMSessionValidState"))
-            vmSessionValidState.ContinueWith(Sub(t)
-                                                 getVMSessionValidStateTask = t.Result
-                                             End Sub)
+            Dim sessionStateContinuation As Task = vmSessionValidState.ContinueWith(Sub(t)
+                                                                                        getVMSessionValidStateTask = t.Result
+                                                                                    End Sub)
             Dim tasks As New List(Of Task(Of Boolean))()
 
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() GetVendorViolation(configList, versions)))
@@ -475,6 +481,7 @@ Partial Public Class CacheConfigService
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "VendorEvaluator")))
 
             Task.WaitAll(tasks.ToArray())
+            sessionStateContinuation.Wait()
 
             For Each cacheTask As Task(Of Boolean) In tasks
                 cacheChanged = cacheTask.Result

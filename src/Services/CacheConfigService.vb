@@ -263,16 +263,18 @@ Namespace Services
 
 
             Dim businessEntity As TALMEBEX.Services.SystemAdministration.BusinessObjects.CacheConfigDatasetEntity
-            businessEntity = Me._translatorService.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.CacheConfigDatasetEntity)(entity)
+            Try
+                businessEntity = Me._translatorService.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.CacheConfigDatasetEntity)(entity)
 
-            Me.InstantiateSystemAdminProxyService()
+                Me.InstantiateSystemAdminProxyService()
 
-            businessEntity = Me._systemAdminProxyService.SaveCacheConfig(businessEntity)
+                businessEntity = Me._systemAdminProxyService.SaveCacheConfig(businessEntity)
 
-            entity = Me._translatorService.Translate(Of cCacheConfigDatasetEntity)(businessEntity)
-
-            Me._translatorService.RemoveEntityTranslator(translator)
-            Me._translatorService.RemoveEntityTranslator(listTranslator)
+                entity = Me._translatorService.Translate(Of cCacheConfigDatasetEntity)(businessEntity)
+            Finally
+                Me._translatorService.RemoveEntityTranslator(translator)
+                Me._translatorService.RemoveEntityTranslator(listTranslator)
+            End Try
 
             Return entity.cCacheConfigList
 
@@ -330,12 +332,14 @@ Namespace Services
                 Me._translatorService.RegisterEntityTranslator(questionTranslator)
                 Me._translatorService.RegisterEntityTranslator(answerTranslator)
 
-                surveys = Me._translatorService.Translate(Of TALMEBEX.SurveyController.Interface.BusinessEntities.cSurveyReadonlyDatasetEntity)(Me._systemAdminCSProxyService.GetSurveys(suppressRelogin))
-
-                Me._translatorService.RemoveEntityTranslator(translator)
-                Me._translatorService.RemoveEntityTranslator(listTranslator)
-                Me._translatorService.RemoveEntityTranslator(questionTranslator)
-                Me._translatorService.RemoveEntityTranslator(answerTranslator)
+                Try
+                    surveys = Me._translatorService.Translate(Of TALMEBEX.SurveyController.Interface.BusinessEntities.cSurveyReadonlyDatasetEntity)(Me._systemAdminCSProxyService.GetSurveys(suppressRelogin))
+                Finally
+                    Me._translatorService.RemoveEntityTranslator(translator)
+                    Me._translatorService.RemoveEntityTranslator(listTranslator)
+                    Me._translatorService.RemoveEntityTranslator(questionTranslator)
+                    Me._translatorService.RemoveEntityTranslator(answerTranslator)
+                End Try
 
                 Dim sleepCount As Byte = 0
                 Dim redo As Boolean = True
