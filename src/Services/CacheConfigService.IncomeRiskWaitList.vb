@@ -106,14 +106,14 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ioex As IOException
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ex As Exception
@@ -203,14 +203,14 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ioex As IOException
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ex As Exception
@@ -292,14 +292,14 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ioex As IOException
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ex As Exception
@@ -377,14 +377,14 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ioex As IOException
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ex As Exception
@@ -470,14 +470,14 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ioex As IOException
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ex As Exception
@@ -564,14 +564,14 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ioex As IOException
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ex As Exception
@@ -643,14 +643,14 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ioex As IOException
                     If i > 5 Then
                         Throw
                     Else
-                        i += CType(1, Byte)
+                        i += 1
                         Thread.Sleep(2000)
                     End If
                 Catch ex As Exception

@@ -83,9 +83,7 @@ Namespace Services
                             Throw
                         End If
 
-                        ' 1S is a Short literal, and the sum is narrowed back to Byte. This stays
-                        ' in range because the count never goes past 6.
-                        retryCount += 1S
+                        retryCount += 1
                         ' The calling thread is blocked for the whole wait, and any lock held by
                         ' the caller stays held.
                         System.Threading.Thread.Sleep(2000)
@@ -94,7 +92,7 @@ Namespace Services
                             Throw
                         End If
 
-                        retryCount += 1S
+                        retryCount += 1
                         System.Threading.Thread.Sleep(2000)
                     Catch ex As Exception
                         ' Any exception other than the two storage kinds above leaves the loop at
@@ -181,14 +179,14 @@ Namespace Services
                             Throw
                         End If
 
-                        retryCount += 1S
+                        retryCount += 1
                         System.Threading.Thread.Sleep(2000)
                     Catch ex As System.IO.IOException
                         If retryCount > 5 Then
                             Throw
                         End If
 
-                        retryCount += 1S
+                        retryCount += 1
                         System.Threading.Thread.Sleep(2000)
                     Catch ex As Exception
                         Throw
@@ -258,14 +256,14 @@ Namespace Services
                                 Throw
                             End If
 
-                            retryCount += 1S
+                            retryCount += 1
                             System.Threading.Thread.Sleep(2000)
                         Catch ex As System.IO.IOException
                             If retryCount > 5 Then
                                 Throw
                             End If
 
-                            retryCount += 1S
+                            retryCount += 1
                             System.Threading.Thread.Sleep(2000)
                         Catch ex As Exception
                             Throw
@@ -346,14 +344,14 @@ Namespace Services
                             Throw
                         End If
 
-                        retryCount += 1S
+                        retryCount += 1
                         System.Threading.Thread.Sleep(2000)
                     Catch ex As System.IO.IOException
                         If retryCount > 5 Then
                             Throw
                         End If
 
-                        retryCount += 1S
+                        retryCount += 1
                         System.Threading.Thread.Sleep(2000)
                     Catch ex As Exception
                         Throw
@@ -422,14 +420,14 @@ Namespace Services
                             Throw
                         End If
 
-                        retryCount += 1S
+                        retryCount += 1
                         System.Threading.Thread.Sleep(2000)
                     Catch ex As System.IO.IOException
                         If retryCount > 5 Then
                             Throw
                         End If
 
-                        retryCount += 1S
+                        retryCount += 1
                         System.Threading.Thread.Sleep(2000)
                     Catch ex As Exception
                         Throw
@@ -493,14 +491,14 @@ Namespace Services
                                 Throw
                             End If
 
-                            retryCount += 1S
+                            retryCount += 1
                             System.Threading.Thread.Sleep(2000)
                         Catch ex As System.IO.IOException
                             If retryCount > 5 Then
                                 Throw
                             End If
 
-                            retryCount += 1S
+                            retryCount += 1
                             System.Threading.Thread.Sleep(2000)
                         Catch ex As Exception
                             Throw
@@ -557,14 +555,14 @@ Namespace Services
                                 Throw
                             End If
 
-                            retryCount += 1S
+                            retryCount += 1
                             System.Threading.Thread.Sleep(2000)
                         Catch ex As System.IO.IOException
                             If retryCount > 5 Then
                                 Throw
                             End If
 
-                            retryCount += 1S
+                            retryCount += 1
                             System.Threading.Thread.Sleep(2000)
                         Catch ex As Exception
                             Throw

@@ -93,7 +93,7 @@ Namespace Services
                     Try
                         ' This uses the same name "PG" that the wrappers below pass to
                         ' CheckIfVersionChanged, so the version key and the cache stay paired.
-                        With CType(CacheFactory.GetCacheManager("PG"), CacheManager)
+                        With CacheFactory.GetCacheManager("PG")
                             ' A retry runs the whole Contains, Flush and Add sequence again. A
                             ' failure between Flush and Add is therefore covered by the next pass
                             ' rather than leaving the key missing.
@@ -179,7 +179,7 @@ Namespace Services
                 Dim tryAgain As Boolean = True
                 While tryAgain = True
                     Try
-                        With CType(CacheFactory.GetCacheManager("BFPC"), CacheManager)
+                        With CacheFactory.GetCacheManager("BFPC")
                             If (.Contains("Data")) Then
                                 .Flush()
                             End If
@@ -264,7 +264,7 @@ Namespace Services
                 Dim tryAgain As Boolean = True
                 While tryAgain = True
                     Try
-                        With CType(CacheFactory.GetCacheManager("CardReader"), CacheManager)
+                        With CacheFactory.GetCacheManager("CardReader")
                             If (.Contains("Data")) Then
                                 .Flush()
                             End If
@@ -345,11 +345,11 @@ Namespace Services
                         ' attempt fails with a storage or IO exception, it falls through to the
                         ' retry handlers below.
                         Try
-                            bfpcCache = CType(CacheFactory.GetCacheManager("BFPCDoc"), CacheManager)
+                            bfpcCache = CacheFactory.GetCacheManager("BFPCDoc")
                         Catch ex As Exception
                             Dim backingStore As New TALMEBEX.ApplicationBlocks.Caching.IsolatedStorageBackingStore("BFPCDoc")
                             backingStore.Flush()
-                            bfpcCache = CType(CacheFactory.GetCacheManager("BFPCDoc"), CacheManager)
+                            bfpcCache = CacheFactory.GetCacheManager("BFPCDoc")
                         End Try
 
                         With bfpcCache
@@ -432,7 +432,7 @@ Namespace Services
                 Dim tryAgain As Boolean = True
                 While tryAgain = True
                     Try
-                        With CType(CacheFactory.GetCacheManager("Educators"), CacheManager)
+                        With CacheFactory.GetCacheManager("Educators")
                             If (.Contains("Data")) Then
                                 .Flush()
                             End If
@@ -510,7 +510,7 @@ Namespace Services
                 Dim tryAgain As Boolean = True
                 While tryAgain = True
                     Try
-                        With CType(CacheFactory.GetCacheManager("Organization"), CacheManager)
+                        With CacheFactory.GetCacheManager("Organization")
                             If (.Contains("Data")) Then
                                 .Flush()
                             End If
@@ -586,7 +586,7 @@ Namespace Services
                 Dim tryAgain As Boolean = True
                 While tryAgain = True
                     Try
-                        With CType(CacheFactory.GetCacheManager("UITemplate"), CacheManager)
+                        With CacheFactory.GetCacheManager("UITemplate")
                             If (.Contains("Data")) Then
                                 .Flush()
                             End If

@@ -58,7 +58,7 @@ Namespace Services
                 While retry
                     Try
                         ' update cache
-                        Dim cacheManager = CType(ApplicationBlocks.Caching.CacheFactory.GetCacheManager("PGWtGeo"), ApplicationBlocks.Caching.CacheManager)
+                        Dim cacheManager = ApplicationBlocks.Caching.CacheFactory.GetCacheManager("PGWtGeo")
                         ' Flush empties the whole "PGWtGeo" cache, not just one key, so afterwards
                         ' it holds only the fresh list under "Data". Readers look up that key, so
                         ' the name must stay the same here and in every sibling method.
@@ -74,13 +74,13 @@ Namespace Services
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As IOException
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As Exception
                         Throw
@@ -150,7 +150,7 @@ Namespace Services
                 While retry
                     Try
                         ' update cache
-                        Dim cacheManager = CType(ApplicationBlocks.Caching.CacheFactory.GetCacheManager("PGWeight"), ApplicationBlocks.Caching.CacheManager)
+                        Dim cacheManager = ApplicationBlocks.Caching.CacheFactory.GetCacheManager("PGWeight")
                         If cacheManager.Contains("Data") Then cacheManager.Flush()
                         ' Only the weight list is stored here. The geography list from the same
                         ' fetch goes to "PGWtGeo".
@@ -161,13 +161,13 @@ Namespace Services
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As IOException
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As Exception
                         Throw
@@ -234,7 +234,7 @@ Namespace Services
                 While retry
                     Try
                         ' update cache
-                        Dim cacheManager = CType(ApplicationBlocks.Caching.CacheFactory.GetCacheManager("Institution"), ApplicationBlocks.Caching.CacheManager)
+                        Dim cacheManager = ApplicationBlocks.Caching.CacheFactory.GetCacheManager("Institution")
                         If cacheManager.Contains("Data") Then cacheManager.Flush()
                         cacheManager.Add("Data", baseEntity.cInstitutionReadonlyList)
 
@@ -243,13 +243,13 @@ Namespace Services
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As IOException
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As Exception
                         Throw
@@ -314,7 +314,7 @@ Namespace Services
                 While retry
                     Try
                         ' update cache
-                        Dim cacheManager = CType(ApplicationBlocks.Caching.CacheFactory.GetCacheManager("ClaimErrorCode"), ApplicationBlocks.Caching.CacheManager)
+                        Dim cacheManager = ApplicationBlocks.Caching.CacheFactory.GetCacheManager("ClaimErrorCode")
                         If cacheManager.Contains("Data") Then cacheManager.Flush()
                         cacheManager.Add("Data", baseEntity.cClaimErrorCodeReadonlyList)
 
@@ -323,13 +323,13 @@ Namespace Services
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As IOException
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As Exception
                         Throw
@@ -430,7 +430,7 @@ Namespace Services
                 While retry
                     Try
                         ' update cache
-                        Dim cacheManager = CType(ApplicationBlocks.Caching.CacheFactory.GetCacheManager("Nutrition"), ApplicationBlocks.Caching.CacheManager)
+                        Dim cacheManager = ApplicationBlocks.Caching.CacheFactory.GetCacheManager("Nutrition")
                         If cacheManager.Contains("Data") Then cacheManager.Flush()
                         ' Only the topic list is cached. Pamphlets reach the cache through their
                         ' topics, carrying the names set above.
@@ -441,13 +441,13 @@ Namespace Services
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As IOException
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As Exception
                         Throw
@@ -518,7 +518,7 @@ Namespace Services
                     While retry
                         Try
                             ' update cache
-                            Dim cacheManager = CType(ApplicationBlocks.Caching.CacheFactory.GetCacheManager("ClassTitle"), ApplicationBlocks.Caching.CacheManager)
+                            Dim cacheManager = ApplicationBlocks.Caching.CacheFactory.GetCacheManager("ClassTitle")
                             If cacheManager.Contains("Data") Then cacheManager.Flush()
                             cacheManager.Add("Data", baseEntity.cNutritionEdClassList)
 
@@ -527,13 +527,13 @@ Namespace Services
                             If retries > 5 Then
                                 Throw
                             End If
-                            retries += CType(1, Byte)
+                            retries += 1
                             Thread.Sleep(2000)
                         Catch ex As IOException
                             If retries > 5 Then
                                 Throw
                             End If
-                            retries += CType(1, Byte)
+                            retries += 1
                             Thread.Sleep(2000)
                         Catch ex As Exception
                             Throw
@@ -616,7 +616,7 @@ Namespace Services
                         Try
                             ' Creating the manager can fail on its own, separately from the write
                             ' below.
-                            cacheManager = CType(ApplicationBlocks.Caching.CacheFactory.GetCacheManager("FMNP"), ApplicationBlocks.Caching.CacheManager)
+                            cacheManager = ApplicationBlocks.Caching.CacheFactory.GetCacheManager("FMNP")
                         Catch ex As Exception
                             ' On any failure to create the manager, the "FMNP" isolated-storage
                             ' backing store is flushed and creation is tried once more. A second
@@ -624,7 +624,7 @@ Namespace Services
                             ' retried, anything else is rethrown.
                             Dim backingStore = New ApplicationBlocks.Caching.IsolatedStorageBackingStore("FMNP")
                             backingStore.Flush()
-                            cacheManager = CType(ApplicationBlocks.Caching.CacheFactory.GetCacheManager("FMNP"), ApplicationBlocks.Caching.CacheManager)
+                            cacheManager = ApplicationBlocks.Caching.CacheFactory.GetCacheManager("FMNP")
                         End Try
 
                         If cacheManager.Contains("Data") Then cacheManager.Flush()
@@ -635,13 +635,13 @@ Namespace Services
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As IOException
                         If retries > 5 Then
                             Throw
                         End If
-                        retries += CType(1, Byte)
+                        retries += 1
                         Thread.Sleep(2000)
                     Catch ex As Exception
                         Throw
