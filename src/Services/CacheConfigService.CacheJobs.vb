@@ -47,9 +47,9 @@ Partial Public Class CacheConfigService
                 InstantiateSystemAdminProxyService()
                 Dim userId As String = _loginService.GetUserApplicationSetting().UserID
                 Dim translator As New AdminUtilityDatasetTranslator()
-                Dim translator1 As New StateReadOnlyTranslator()
+                Dim listTranslator As New StateReadOnlyTranslator()
                 _translatorService.RegisterEntityTranslator(translator)
-                _translatorService.RegisterEntityTranslator(translator1)
+                _translatorService.RegisterEntityTranslator(listTranslator)
                 ' The two translators are registered on the shared translator service only around
                 ' this one Translate call. The list comes from the server before any local write
                 ' is tried.
@@ -58,7 +58,7 @@ Partial Public Class CacheConfigService
                     adminUtilityDatasetEntity = _translatorService.Translate(Of cAdminUtilityDatasetEntity)(_systemAdminProxyService.GetAllStates())
                 Finally
                     _translatorService.RemoveEntityTranslator(translator)
-                    _translatorService.RemoveEntityTranslator(translator1)
+                    _translatorService.RemoveEntityTranslator(listTranslator)
                 End Try
                 ' Only IsolatedStorageException and IOException are retried, with a 2 s pause each
                 ' time. The rethrow comes once retryCount exceeds NumericConstants.Five, which
@@ -178,25 +178,25 @@ Partial Public Class CacheConfigService
                     ' returned.
                     If Not manager Is Nothing Then
                         If manager.Contains("Data") Then
-                            Dim cahceEntries As Object = manager.GetData("Data")
+                            Dim cacheEntries As Object = manager.GetData("Data")
                             ' A stored Dictionary(Of String, Byte) is copied into a new
                             ' ConcurrentDictionary(Of String, Short), with each value raised by
                             ' NumericConstants.FiveTwelve. For example, a stored 3 comes back as 3
                             ' + FiveTwelve. The converted dictionary is not written back here; it
                             ' reaches the store only if UpdateCacheVersions runs later.
-                            If TypeOf cahceEntries Is Dictionary(Of String, Byte) Then
-                                Dim cahceEntries1 As Dictionary(Of String, Byte) = DirectCast(cahceEntries, Dictionary(Of String, Byte))
+                            If TypeOf cacheEntries Is Dictionary(Of String, Byte) Then
+                                Dim storedVersions As Dictionary(Of String, Byte) = DirectCast(cacheEntries, Dictionary(Of String, Byte))
                                 versions = New ConcurrentDictionary(Of String, Short)
-                                For Each cacheKey As String In cahceEntries1.Keys
-                                    Dim cacheVersion As Short = Convert.ToInt16(cahceEntries1(cacheKey))
+                                For Each cacheKey As String In storedVersions.Keys
+                                    Dim cacheVersion As Short = Convert.ToInt16(storedVersions(cacheKey))
                                     cacheVersion += NumericConstants.FiveTwelve
                                     versions.TryAdd(cacheKey, cacheVersion)
                                 Next
-                            ElseIf TypeOf cahceEntries Is Dictionary(Of String, Short) Then
-                                Dim cahceEntries1 As Dictionary(Of String, Short) = DirectCast(cahceEntries, Dictionary(Of String, Short))
+                            ElseIf TypeOf cacheEntries Is Dictionary(Of String, Short) Then
+                                Dim storedVersions As Dictionary(Of String, Short) = DirectCast(cacheEntries, Dictionary(Of String, Short))
                                 versions = New ConcurrentDictionary(Of String, Short)
-                                For Each cacheKey As String In cahceEntries1.Keys
-                                    Dim cacheVersion As Short = cahceEntries1(cacheKey)
+                                For Each cacheKey As String In storedVersions.Keys
+                                    Dim cacheVersion As Short = storedVersions(cacheKey)
                                     versions.TryAdd(cacheKey, cacheVersion)
                                 Next
                             Else
@@ -204,7 +204,7 @@ Partial Public Class CacheConfigService
                                 ' ConcurrentDictionary(Of String, Short). Another type makes
                                 ' DirectCast throw InvalidCastException, which the generic catch
                                 ' rethrows without a retry.
-                                versions = DirectCast(cahceEntries, ConcurrentDictionary(Of String, Short))
+                                versions = DirectCast(cacheEntries, ConcurrentDictionary(Of String, Short))
                             End If
                         Else
                             ' With no stored entry, an empty dictionary is created and stored at
@@ -257,12 +257,12 @@ Partial Public Class CacheConfigService
             ' Called before any task starts, so an exception here ends the refresh before anything
             ' is reloaded.
             _systemAdminProxyService.IsMySessionGood()
-            Dim getNutritionSessionValidStateTask As Boolean = False
+            Dim nutritionSessionStateChanged As Boolean = False
 
             Dim nutritionSessionValidState As Task(Of Boolean) = Task(Of Boolean).Factory.StartNew(Function() _
                                                                                                           ClearCache(configList, versions, "NutritionSessionValidState"))
             Dim sessionStateContinuation As Task = nutritionSessionValidState.ContinueWith(Sub(t)
-                                                                                               getNutritionSessionValidStateTask = t.Result
+                                                                                               nutritionSessionStateChanged = t.Result
                                                                                            End Sub)
             Dim tasks As New List(Of Task(Of Boolean))()
             tasks.Add(Task(Of Boolean).Factory.StartNew(Function() ClearCache(configList, versions, "FirstNames")))
@@ -303,7 +303,7 @@ Partial Public Class CacheConfigService
                     Exit For
                 End If
             Next
-            cacheChanged = If(getNutritionSessionValidStateTask, True, cacheChanged)
+            cacheChanged = If(nutritionSessionStateChanged, True, cacheChanged)
 
 
         Catch ex As AggregateException
@@ -461,12 +461,12 @@ Partial Public Class CacheConfigService
         InstantiateFoodManagementProxyService()
         Try
             _systemAdminProxyService.IsMySessionGood()
-            Dim getVMSessionValidStateTask As Boolean = False
+            Dim vmSessionStateChanged As Boolean = False
 
             Dim vmSessionValidState As Task(Of Boolean) = Task(Of Boolean).Factory.StartNew(Function() _
                                                                                                    ClearCache(configList, versions, "VMSessionValidState"))
             Dim sessionStateContinuation As Task = vmSessionValidState.ContinueWith(Sub(t)
-                                                                                        getVMSessionValidStateTask = t.Result
+                                                                                        vmSessionStateChanged = t.Result
                                                                                     End Sub)
             Dim tasks As New List(Of Task(Of Boolean))()
 
@@ -489,7 +489,7 @@ Partial Public Class CacheConfigService
                     Exit For
                 End If
             Next
-            cacheChanged = If(getVMSessionValidStateTask, True, cacheChanged)
+            cacheChanged = If(vmSessionStateChanged, True, cacheChanged)
 
         Catch ex As AggregateException
             Throw ex.Flatten()
@@ -523,13 +523,13 @@ Partial Public Class CacheConfigService
         ' With no config entry for "Chain", nothing is cleared.
         Dim cacheConfig As cCacheConfig = configList.FindFirstInTheList(searchParam)
         If Not cacheConfig Is Nothing Then
-            Dim cahceVersion As Byte = cacheConfig.CCVersionNr
+            Dim cacheVersion As Byte = cacheConfig.CCVersionNr
             ' Passing True makes the work item throw if no IVendorService is registered.
-            Dim _vendorService As IVendorService = _workItem.Services.Get(Of IVendorService)(True)
+            Dim vendorService As IVendorService = _workItem.Services.Get(Of IVendorService)(True)
             ' The configured Byte version is compared with the version the vendor service holds.
             ' On any difference the held list is set to Nothing; nothing is fetched here.
-            If _vendorService.ChainVersion <> cahceVersion Then
-                _vendorService.Chains = Nothing
+            If vendorService.ChainVersion <> cacheVersion Then
+                vendorService.Chains = Nothing
             End If
         End If
     End Sub
@@ -542,10 +542,10 @@ Partial Public Class CacheConfigService
         searchParam.Add("CacheKey", "Owner")
         Dim cacheConfig As cCacheConfig = configList.FindFirstInTheList(searchParam)
         If Not cacheConfig Is Nothing Then
-            Dim cahceVersion As Byte = cacheConfig.CCVersionNr
-            Dim _vendorService As IVendorService = _workItem.Services.Get(Of IVendorService)(True)
-            If _vendorService.OwnerVersion <> cahceVersion Then
-                _vendorService.Owners = Nothing
+            Dim cacheVersion As Byte = cacheConfig.CCVersionNr
+            Dim vendorService As IVendorService = _workItem.Services.Get(Of IVendorService)(True)
+            If vendorService.OwnerVersion <> cacheVersion Then
+                vendorService.Owners = Nothing
             End If
         End If
     End Sub
@@ -558,10 +558,10 @@ Partial Public Class CacheConfigService
         searchParam.Add("CacheKey", "Wholesaler")
         Dim cacheConfig As cCacheConfig = configList.FindFirstInTheList(searchParam)
         If Not cacheConfig Is Nothing Then
-            Dim cahceVersion As Byte = cacheConfig.CCVersionNr
-            Dim _vendorService As IVendorService = _workItem.Services.Get(Of IVendorService)(True)
-            If _vendorService.WholesalerVersion <> cahceVersion Then
-                _vendorService.Wholesalers = Nothing
+            Dim cacheVersion As Byte = cacheConfig.CCVersionNr
+            Dim vendorService As IVendorService = _workItem.Services.Get(Of IVendorService)(True)
+            If vendorService.WholesalerVersion <> cacheVersion Then
+                vendorService.Wholesalers = Nothing
             End If
         End If
     End Sub
@@ -575,18 +575,18 @@ Partial Public Class CacheConfigService
 
                 InstantiateSystemAdminVMProxyService()
                 Dim translator As New VendorStatusCodeDatasetTranslator()
-                Dim translator2 As New VendorStatusCodeTranslator()
-                Dim translator1 As New VendorStatusChangeCodeTranslator()
+                Dim listTranslator As New VendorStatusCodeTranslator()
+                Dim changeCodeTranslator As New VendorStatusChangeCodeTranslator()
                 _translatorService.RegisterEntityTranslator(translator)
-                _translatorService.RegisterEntityTranslator(translator2)
-                _translatorService.RegisterEntityTranslator(translator1)
+                _translatorService.RegisterEntityTranslator(listTranslator)
+                _translatorService.RegisterEntityTranslator(changeCodeTranslator)
 
                 ' All three translators must be registered before Translate. They are removed
                 ' right after, before the store write.
                 Dim vendorStatusCodeDatasetEntity As cVendorStatusCodeDatasetEntity = _translatorService.Translate(Of cVendorStatusCodeDatasetEntity)(_systemAdminVMProxyService.GetVendorStatusCode())
                 _translatorService.RemoveEntityTranslator(translator)
-                _translatorService.RemoveEntityTranslator(translator2)
-                _translatorService.RemoveEntityTranslator(translator1)
+                _translatorService.RemoveEntityTranslator(listTranslator)
+                _translatorService.RemoveEntityTranslator(changeCodeTranslator)
 
                 Dim retryCount As Byte = NumericConstants.ZeroByte
                 Dim shouldRetry As Boolean = True
@@ -648,10 +648,10 @@ Partial Public Class CacheConfigService
         searchParam.Add("CacheKey", "VendorViolation")
         Dim cacheConfig As cCacheConfig = configList.FindFirstInTheList(searchParam)
         If Not cacheConfig Is Nothing Then
-            Dim cahceVersion As Byte = cacheConfig.CCVersionNr
-            Dim _vendorService As IVendorService = _workItem.Services.Get(Of IVendorService)(True)
-            If _vendorService.VendorViolationVersion <> cahceVersion Then
-                _vendorService.VendorViolations = Nothing
+            Dim cacheVersion As Byte = cacheConfig.CCVersionNr
+            Dim vendorService As IVendorService = _workItem.Services.Get(Of IVendorService)(True)
+            If vendorService.VendorViolationVersion <> cacheVersion Then
+                vendorService.VendorViolations = Nothing
             End If
         End If
     End Sub

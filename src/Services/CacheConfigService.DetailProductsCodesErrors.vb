@@ -116,9 +116,9 @@ Namespace Services
                         ' NotifyDetailProductAvailable therefore fires at most once per entry, and
                         ' only when the stored flag was True.
                         If (_asyncCallsList.ContainsKey(1)) Then
-                            Dim pri As Boolean = _asyncCallsList.Item(1)
-                            _asyncCallsList.TryRemove(1, pri)
-                            If (pri = True) Then
+                            Dim notifyRequested As Boolean = _asyncCallsList.Item(1)
+                            _asyncCallsList.TryRemove(1, notifyRequested)
+                            If (notifyRequested = True) Then
                                 ' Handlers run on the background broker thread while the
                                 ' "FoodRule" lock is still held.
                                 RaiseEvent NotifyDetailProductAvailable(Me, New Infrastructure.Interface.EventArgs(Of Short)(1))
@@ -219,13 +219,13 @@ Namespace Services
         Private Function ClearZipCodes(ByVal configList As ClientList(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
             ' Clears instead of reloading. When CheckIfVersionChanged returns True, the whole
             ' ZipCode cache is flushed and left empty. The same value is returned to the caller.
-            Dim sameVersion = CheckIfVersionChanged(configList, versions, "ZipCode")
+            Dim versionChanged = CheckIfVersionChanged(configList, versions, "ZipCode")
 
-            If sameVersion Then 'Only load the data if the versions are different 
+            If versionChanged Then 'Only load the data if the versions are different 
                 FlushCache("ZipCode")
             End If
             ' Returns the version check result whether or not the flush ran.
-            Return sameVersion
+            Return versionChanged
         End Function
 
         ''' <summary>
@@ -283,13 +283,13 @@ Namespace Services
                     Dim listManagementTranslator As New EntityTranslators.ListManagementDatasetTranslator
                     Dim codeTypeTranslator As New EntityTranslators.CodeTypeTranslator
                     Dim codeTranslator As New EntityTranslators.CodeTranslator
-                    Dim codeEnglishTranslator As New EntityTranslators.CodeForeignLanguageTranslator
+                    Dim codeForeignLanguageTranslator As New EntityTranslators.CodeForeignLanguageTranslator
 
                     'Register Translators
                     _translatorService.RegisterEntityTranslator(listManagementTranslator)
                     _translatorService.RegisterEntityTranslator(codeTypeTranslator)
                     _translatorService.RegisterEntityTranslator(codeTranslator)
-                    _translatorService.RegisterEntityTranslator(codeEnglishTranslator)
+                    _translatorService.RegisterEntityTranslator(codeForeignLanguageTranslator)
 
                     'Get Codes from the proxy service
                     Dim listMngntDatasetEntity As CodeController.Interface.BusinessEntities.cListManagementDatasetEntity = _translatorService.Translate(Of CodeController.Interface.BusinessEntities.cListManagementDatasetEntity)(_systemAdminProxyService.GetListManagement())
@@ -298,7 +298,7 @@ Namespace Services
                     _translatorService.RemoveEntityTranslator(listManagementTranslator)
                     _translatorService.RemoveEntityTranslator(codeTypeTranslator)
                     _translatorService.RemoveEntityTranslator(codeTranslator)
-                    _translatorService.RemoveEntityTranslator(codeEnglishTranslator)
+                    _translatorService.RemoveEntityTranslator(codeForeignLanguageTranslator)
 
                     Dim errorCount As Byte = 0
                     Dim goAhead As Boolean = True
@@ -334,15 +334,15 @@ Namespace Services
         Private Function GetCodes(ByVal configList As ClientList(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
             ' Loads only when CheckIfVersionChanged returns True. The same value is returned so
             ' the caller can tell whether a reload happened.
-            Dim sameVersion = CheckIfVersionChanged(configList, versions, "Code")
-            GetCodes(sameVersion)
-            Return sameVersion
+            Dim versionChanged = CheckIfVersionChanged(configList, versions, "Code")
+            GetCodes(versionChanged)
+            Return versionChanged
         End Function
 
         Private Function GetCodes(ByVal configList As ConcurrentBag(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
-            Dim sameVersion = CheckIfVersionChanged(configList, versions, "Code")
-            GetCodes(sameVersion)
-            Return sameVersion
+            Dim versionChanged = CheckIfVersionChanged(configList, versions, "Code")
+            GetCodes(versionChanged)
+            Return versionChanged
         End Function
 #End Region
 
@@ -409,10 +409,10 @@ Namespace Services
         End Sub
 
         Private Function GetEBTMessageTypes(ByVal configList As ClientList(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
-            Dim sameVersion = CheckIfVersionChanged(configList, versions, "EBTMessage")
+            Dim versionChanged = CheckIfVersionChanged(configList, versions, "EBTMessage")
 
-            GetEBTMessageTypes(sameVersion)
-            Return sameVersion
+            GetEBTMessageTypes(versionChanged)
+            Return versionChanged
         End Function
 
         ''' <summary>
@@ -420,10 +420,10 @@ Namespace Services
         ''' does not.
         ''' </summary>
         Private Function GetEBTMessageTypes(ByVal configList As ConcurrentBag(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
-            Dim sameVersion = CheckIfVersionChanged(configList, versions, "EBTMessage")
+            Dim versionChanged = CheckIfVersionChanged(configList, versions, "EBTMessage")
 
-            GetEBTMessageTypes(sameVersion, True)
-            Return sameVersion
+            GetEBTMessageTypes(versionChanged, True)
+            Return versionChanged
         End Function
 #End Region
 
@@ -434,20 +434,20 @@ Namespace Services
                 SyncLock "PrStandard"
                     InstantiateSystemAdminSchedulerProxyService()
                     'Translate the Processing Standards Business Entities
-                    Dim processingStandardTranslator As New EntityTranslators.ProcessingStandardsDataSetTranslator
+                    Dim processingStandardsDatasetTranslator As New EntityTranslators.ProcessingStandardsDataSetTranslator
                     Dim processingStandardCategoryTranslator As New EntityTranslators.ProcessingStandardCategoryTranslator
-                    Dim processingStandardTranslatorTranslator As New EntityTranslators.ProcessingStandardTranslator
+                    Dim processingStandardTranslator As New EntityTranslators.ProcessingStandardTranslator
                     'Register Translators
-                    _translatorService.RegisterEntityTranslator(processingStandardTranslator)
+                    _translatorService.RegisterEntityTranslator(processingStandardsDatasetTranslator)
                     _translatorService.RegisterEntityTranslator(processingStandardCategoryTranslator)
-                    _translatorService.RegisterEntityTranslator(processingStandardTranslatorTranslator)
+                    _translatorService.RegisterEntityTranslator(processingStandardTranslator)
                     'Get processing Standards from the proxy service
                     Dim processingStandardDatasetEntity As ProcessingStandardsController.Interface.BusinessEntities.cProcessingStandardsDataSetEntity = _translatorService.Translate(Of _
                      ProcessingStandardsController.Interface.BusinessEntities.cProcessingStandardsDataSetEntity)(_systemAdminSchedulerProxyService.GetProcessingStandards())
                     'Unregister Translators
-                    _translatorService.RemoveEntityTranslator(processingStandardTranslator)
+                    _translatorService.RemoveEntityTranslator(processingStandardsDatasetTranslator)
                     _translatorService.RemoveEntityTranslator(processingStandardCategoryTranslator)
-                    _translatorService.RemoveEntityTranslator(processingStandardTranslatorTranslator)
+                    _translatorService.RemoveEntityTranslator(processingStandardTranslator)
 
 
                     Dim errorCount As Byte = 0
@@ -496,9 +496,9 @@ Namespace Services
             End If
         End Sub
         Private Function GetProcessingStandards(ByVal configList As ClientList(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
-            Dim sameVersion = CheckIfVersionChanged(configList, versions, "PrStandard")
-            GetProcessingStandards(sameVersion)
-            Return sameVersion
+            Dim versionChanged = CheckIfVersionChanged(configList, versions, "PrStandard")
+            GetProcessingStandards(versionChanged)
+            Return versionChanged
         End Function
 
 #End Region
@@ -555,16 +555,16 @@ Namespace Services
             End If
         End Sub
         Private Function GetErrors(ByVal configList As ClientList(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
-            Dim sameVersion = CheckIfVersionChanged(configList, versions, "Errors")
+            Dim versionChanged = CheckIfVersionChanged(configList, versions, "Errors")
 
-            GetErrors(sameVersion)
-            Return sameVersion
+            GetErrors(versionChanged)
+            Return versionChanged
         End Function
 
         Private Function GetErrors(ByVal configList As ConcurrentBag(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
-            Dim sameVersion = CheckIfVersionChanged(configList, versions, "Errors")
-            GetErrors(sameVersion)
-            Return sameVersion
+            Dim versionChanged = CheckIfVersionChanged(configList, versions, "Errors")
+            GetErrors(versionChanged)
+            Return versionChanged
         End Function
 #End Region
 

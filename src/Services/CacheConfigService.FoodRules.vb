@@ -43,8 +43,8 @@ Namespace Services
 
                 InstantiateFoodManagementProxyService()
 
-                'register ProfileTranslator
-                Dim profileTranslator As New TALMEBEX.CacheConfigController.EntityTranslators.FoodRulesReadOnlyDatasetTranslator
+                'register the translators
+                Dim foodRulesTranslator As New TALMEBEX.CacheConfigController.EntityTranslators.FoodRulesReadOnlyDatasetTranslator
 
                 Dim detailProductReadOnlyTranslator As New TALMEBEX.CacheConfigController.EntityTranslators.DetailProductReadOnlyTranslator
 
@@ -92,7 +92,7 @@ Namespace Services
 
                 ' Every translator must be registered before the Translate call below, because the
                 ' translator service resolves them at that call.
-                _translatorService.RegisterEntityTranslator(profileTranslator)
+                _translatorService.RegisterEntityTranslator(foodRulesTranslator)
 
                 _translatorService.RegisterEntityTranslator(detailProductReadOnlyTranslator)
 
@@ -148,7 +148,7 @@ Namespace Services
                     ' The translators are removed right after the single Translate call, even
                     ' when the fetch or the translation throws, so the service holds them only
                     ' for this fetch.
-                    _translatorService.RemoveEntityTranslator(profileTranslator)
+                    _translatorService.RemoveEntityTranslator(foodRulesTranslator)
 
                     _translatorService.RemoveEntityTranslator(detailProductReadOnlyTranslator)
 

@@ -55,28 +55,28 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
             Me.InstantiateSystemAdminCSProxyService()
 
             Dim translator As New IncomeGuidelinesReadOnlyDatasetTranslator ' to map proxy DS to entity
-            Dim translator1 As New IncomeGuidelineROTranslator
+            Dim listTranslator As New IncomeGuidelineROTranslator
             ' Both translators must be registered before Translate so the proxy dataset and its
             ' rows can be mapped. Removing them afterwards keeps them registered only for this
             ' call.
             Me._translatorService.RegisterEntityTranslator(translator)
-            Me._translatorService.RegisterEntityTranslator(translator1)
+            Me._translatorService.RegisterEntityTranslator(listTranslator)
             ' The server is called once, outside the retry loop. A storage retry only repeats the
             ' cache write and never fetches the data again.
             Dim dataSet As cIncomeGuidelinesReadOnlyDatasetEntity = Me._translatorService.Translate(Of cIncomeGuidelinesReadOnlyDatasetEntity)(Me._systemAdminCSProxyService.GetIncomeGuidelinesReadOnly(suppressRelogin))
             Me._translatorService.RemoveEntityTranslator(translator)
-            Me._translatorService.RemoveEntityTranslator(translator1)
+            Me._translatorService.RemoveEntityTranslator(listTranslator)
 
             ' i counts storage failures. A retry happens while i is 0 to 5, so there are up to 7
             ' attempts and 6 waits of 2000 ms, which is about 12 s of sleep. The eighth failure
             ' would never be reached: the seventh is rethrown. The Byte cannot overflow because i
             ' never passes 6.
             Dim i As Byte = 0
-            Dim success As Boolean = True
+            Dim retry As Boolean = True
 
-            ' The loop runs while success is True. Setting it to False after Add is what ends the
+            ' The loop runs while retry is True. Setting it to False after Add is what ends the
             ' loop.
-            While success
+            While retry
 
                 Try
                     Dim cacheMgr As CacheManager
@@ -100,7 +100,7 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                     cacheMgr.Add("Data", dataSet.cIncomeGuidelineROList)
                     ' This is reached only after Add returns, so a failed Add leaves the loop
                     ' running.
-                    success = False
+                    retry = False
 
                 Catch ioEx As IsolatedStorageException
                     If i > 5 Then
@@ -174,17 +174,17 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
             Me.InstantiateSystemAdminCSProxyService()
 
             Dim translator As New HotCardReasonDatasetTranslator ' to map proxy DS to entity
-            Dim translator1 As New HotCardReasonReadOnlyTranslator
+            Dim listTranslator As New HotCardReasonReadOnlyTranslator
             Me._translatorService.RegisterEntityTranslator(translator)
-            Me._translatorService.RegisterEntityTranslator(translator1)
+            Me._translatorService.RegisterEntityTranslator(listTranslator)
             Dim dataSet As cHotCardReasonDatasetEntity = Me._translatorService.Translate(Of cHotCardReasonDatasetEntity)(Me._systemAdminCSProxyService.GetHotCardReasons(suppressRelogin))
             Me._translatorService.RemoveEntityTranslator(translator)
-            Me._translatorService.RemoveEntityTranslator(translator1)
+            Me._translatorService.RemoveEntityTranslator(listTranslator)
 
             Dim i As Byte = 0
-            Dim success As Boolean = True
+            Dim retry As Boolean = True
 
-            While success
+            While retry
 
                 Try
                     Dim cacheMgr As CacheManager
@@ -197,7 +197,7 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
 
                     End If
                     cacheMgr.Add("Data", dataSet.cHotCardReasonReadOnlyList)
-                    success = False
+                    retry = False
 
                 Catch ioEx As IsolatedStorageException
                     If i > 5 Then
@@ -266,17 +266,17 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
             Me.InstantiateSystemAdminCSProxyService()
 
             Dim translator As New GrowthDataDatasetTranslator ' to map proxy DS to entity
-            Dim translator1 As New GrowthDataTranslator
+            Dim listTranslator As New GrowthDataTranslator
             Me._translatorService.RegisterEntityTranslator(translator)
-            Me._translatorService.RegisterEntityTranslator(translator1)
+            Me._translatorService.RegisterEntityTranslator(listTranslator)
             Dim dataSet As cGrowthDataDatasetEntity = Me._translatorService.Translate(Of cGrowthDataDatasetEntity)(Me._systemAdminCSProxyService.GetGrowthData(suppressRelogin))
             Me._translatorService.RemoveEntityTranslator(translator)
-            Me._translatorService.RemoveEntityTranslator(translator1)
+            Me._translatorService.RemoveEntityTranslator(listTranslator)
 
             Dim i As Byte = 0
-            Dim success As Boolean = True
+            Dim retry As Boolean = True
 
-            While success
+            While retry
 
                 Try
                     Dim cacheMgr As CacheManager
@@ -286,7 +286,7 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                     End If
                     ' Only cGrowthDataList is cached, not the whole translated dataset.
                     cacheMgr.Add("Data", dataSet.cGrowthDataList)
-                    success = False
+                    retry = False
 
                 Catch ioEx As IsolatedStorageException
                     If i > 5 Then
@@ -352,17 +352,17 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
             Me.InstantiateSystemAdminCSProxyService()
 
             Dim translator As New BloodWorkRiskValueDataSetTranslator ' to map proxy DS to entity
-            Dim translator1 As New BloodRiskValueTranslator
+            Dim listTranslator As New BloodRiskValueTranslator
             Me._translatorService.RegisterEntityTranslator(translator)
-            Me._translatorService.RegisterEntityTranslator(translator1)
+            Me._translatorService.RegisterEntityTranslator(listTranslator)
             Dim dataSet As cBloodWorkRiskValueDataSetEntity = Me._translatorService.Translate(Of cBloodWorkRiskValueDataSetEntity)(Me._systemAdminCSProxyService.GetBloodWorkRiskValues(suppressRelogin))
             Me._translatorService.RemoveEntityTranslator(translator)
-            Me._translatorService.RemoveEntityTranslator(translator1)
+            Me._translatorService.RemoveEntityTranslator(listTranslator)
 
             Dim i As Byte = 0
-            Dim success As Boolean = True
+            Dim retry As Boolean = True
 
-            While success
+            While retry
 
                 Try
                     Dim cacheMgr As CacheManager
@@ -371,7 +371,7 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                         cacheMgr.Flush()
                     End If
                     cacheMgr.Add("Data", dataSet.cBloodRiskValueList)
-                    success = False
+                    retry = False
 
                 Catch ioEx As IsolatedStorageException
                     If i > 5 Then
@@ -441,20 +441,20 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
             Me.InstantiateSystemAdminCSProxyService()
 
             Dim translator As New RiskDatasetTranslator ' to map proxy DS to entity
-            Dim translator1 As New ParticipantRiskCodeTranslator
-            Dim translator2 As New ParticipantRiskCodePriorityTranslator
+            Dim listTranslator As New ParticipantRiskCodeTranslator
+            Dim priorityTranslator As New ParticipantRiskCodePriorityTranslator
             Me._translatorService.RegisterEntityTranslator(translator)
-            Me._translatorService.RegisterEntityTranslator(translator1)
-            Me._translatorService.RegisterEntityTranslator(translator2)
+            Me._translatorService.RegisterEntityTranslator(listTranslator)
+            Me._translatorService.RegisterEntityTranslator(priorityTranslator)
             Dim dataSet As cRiskDatasetEntity = Me._translatorService.Translate(Of cRiskDatasetEntity)(Me._systemAdminCSProxyService.GetRisk(suppressRelogin))
             Me._translatorService.RemoveEntityTranslator(translator)
-            Me._translatorService.RemoveEntityTranslator(translator1)
-            Me._translatorService.RemoveEntityTranslator(translator2)
+            Me._translatorService.RemoveEntityTranslator(listTranslator)
+            Me._translatorService.RemoveEntityTranslator(priorityTranslator)
 
             Dim i As Byte = 0
-            Dim success As Boolean = True
+            Dim retry As Boolean = True
 
-            While success
+            While retry
 
                 Try
                     Dim cacheMgr As CacheManager
@@ -464,7 +464,7 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                     End If
                     ' Only the participant risk code list is cached under "Data".
                     cacheMgr.Add("Data", dataSet.cParticipantRiskCodeList)
-                    success = False
+                    retry = False
 
                 Catch ioEx As IsolatedStorageException
                     If i > 5 Then
@@ -530,17 +530,17 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
             Me.InstantiateSystemAdminCSProxyService()
 
             Dim translator As New WaitlistDatasetTranslator ' to map proxy DS to entity
-            Dim translator1 As New WaitListCriteriaTranslator
+            Dim listTranslator As New WaitListCriteriaTranslator
             Me._translatorService.RegisterEntityTranslator(translator)
-            Me._translatorService.RegisterEntityTranslator(translator1)
+            Me._translatorService.RegisterEntityTranslator(listTranslator)
             Dim dataSet As cWaitlistDatasetEntity = Me._translatorService.Translate(Of cWaitlistDatasetEntity)(Me._systemAdminCSProxyService.GetWaitList(suppressRelogin))
             Me._translatorService.RemoveEntityTranslator(translator)
-            Me._translatorService.RemoveEntityTranslator(translator1)
+            Me._translatorService.RemoveEntityTranslator(listTranslator)
 
             Dim i As Byte = 0
-            Dim success As Boolean = True
+            Dim retry As Boolean = True
 
-            While success
+            While retry
 
                 Try
                     Dim cacheMgr As CacheManager
@@ -558,7 +558,7 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                         cacheMgr.Flush()
                     End If
                     cacheMgr.Add("Data", dataSet.cWaitListCriteriaList)
-                    success = False
+                    retry = False
 
                 Catch ioEx As IsolatedStorageException
                     If i > 5 Then
@@ -617,17 +617,17 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
             Me.InstantiateSystemAdminVMProxyService()
 
             Dim translator As New PeergroupMinMaxDatasetTranslator ' to map proxy DS to entity
-            Dim translator1 As New VendorPeerGroupCalcRangeTranslator
+            Dim listTranslator As New VendorPeerGroupCalcRangeTranslator
             Me._translatorService.RegisterEntityTranslator(translator)
-            Me._translatorService.RegisterEntityTranslator(translator1)
+            Me._translatorService.RegisterEntityTranslator(listTranslator)
             Dim dataSet As cPeergroupMinMaxDatasetEntity = Me._translatorService.Translate(Of cPeergroupMinMaxDatasetEntity)(Me._systemAdminVMProxyService.GetPeerGroupMinMax())
             Me._translatorService.RemoveEntityTranslator(translator)
-            Me._translatorService.RemoveEntityTranslator(translator1)
+            Me._translatorService.RemoveEntityTranslator(listTranslator)
 
             Dim i As Byte = 0
-            Dim success As Boolean = True
+            Dim retry As Boolean = True
 
-            While success
+            While retry
 
                 Try
                     Dim cacheMgr As CacheManager
@@ -637,7 +637,7 @@ Partial Public Class CacheConfigService : Implements ICacheConfigService, IDispo
                     End If
                     ' Only cVendorPeerGroupCalcRangeList is cached under "PGMinMax".
                     cacheMgr.Add("Data", dataSet.cVendorPeerGroupCalcRangeList)
-                    success = False
+                    retry = False
 
                 Catch ioEx As IsolatedStorageException
                     If i > 5 Then

@@ -29,9 +29,9 @@ Namespace Services
             If versionChanged Then
                 InstantiateSystemAdminCSProxyService()
                 Dim signaturePadPromptTranslator As New EntityTranslators.SignaturePadPromptReadonlyDatasetTranslator
-                Dim tranlator As New EntityTranslators.SignaturePadPromptReadonlyTranslator
+                Dim listTranslator As New EntityTranslators.SignaturePadPromptReadonlyTranslator
                 _translatorService.RegisterEntityTranslator(signaturePadPromptTranslator)
-                _translatorService.RegisterEntityTranslator(tranlator)
+                _translatorService.RegisterEntityTranslator(listTranslator)
 
                 ' The service call and translation run once, before the retry loop. Retries repeat
                 ' only the local cache write, never the fetch.
@@ -41,7 +41,7 @@ Namespace Services
                     ' The translators leave the shared service even when the proxy call or
                     ' Translate throws.
                     _translatorService.RemoveEntityTranslator(signaturePadPromptTranslator)
-                    _translatorService.RemoveEntityTranslator(tranlator)
+                    _translatorService.RemoveEntityTranslator(listTranslator)
                 End Try
 
                 ' The counter is local, so every refresh starts with a full retry budget.
@@ -393,14 +393,14 @@ Namespace Services
             If versionChanged Then
                 InstantiateSystemAdminCSProxyService()
                 Dim interviewStartersDatasetTranslator As New EntityTranslators.InterviewStartersDatasetTranslator
-                Dim tranlator As New EntityTranslators.InterviewStarterTranslator
+                Dim listTranslator As New EntityTranslators.InterviewStarterTranslator
                 _translatorService.RegisterEntityTranslator(interviewStartersDatasetTranslator)
-                _translatorService.RegisterEntityTranslator(tranlator)
+                _translatorService.RegisterEntityTranslator(listTranslator)
                 dataEntity = _translatorService.Translate(Of InterviewStarterController.Interface.BusinessEntities.cInterviewStartersDatasetEntity)(_systemAdminCSProxyService.GetInterviewStarters(suppressRelogin))
                 '' We should badly come up with a way to ensure all locally used translators are removed before their scope is dead. 
                 ''This must be a bug in the current managed entitytranlator service
                 _translatorService.RemoveEntityTranslator(interviewStartersDatasetTranslator)
-                _translatorService.RemoveEntityTranslator(tranlator)
+                _translatorService.RemoveEntityTranslator(listTranslator)
 
                 Dim retryCount As Byte = 0
                 Dim retry As Boolean = True
@@ -463,14 +463,14 @@ Namespace Services
                 SyncLock "TS"
                     InstantiateSystemAdminOPProxyService()
                     Dim datasetTranslator As New EntityTranslators.TimeStudyReadOnlyDatasetTranslator
-                    Dim tranlator As New EntityTranslators.TimeStudyReadOnlyTranslator
+                    Dim listTranslator As New EntityTranslators.TimeStudyReadOnlyTranslator
                     _translatorService.RegisterEntityTranslator(datasetTranslator)
-                    _translatorService.RegisterEntityTranslator(tranlator)
+                    _translatorService.RegisterEntityTranslator(listTranslator)
                     dataEntity = _translatorService.Translate(Of OperationController.Interface.BusinessEntities.cTimeStudyReadOnlyDatasetEntity)(_systemAdminOperationProxyService.GetTimeStudyReadOnly())
                     '' We should badly come up with a way to ensure all locally used translators are removed before their scope is dead. 
                     ''This must be a bug in the current managed entitytranlator service
                     _translatorService.RemoveEntityTranslator(datasetTranslator)
-                    _translatorService.RemoveEntityTranslator(tranlator)
+                    _translatorService.RemoveEntityTranslator(listTranslator)
 
 
                     Dim retryCount As Byte = 0
@@ -528,14 +528,14 @@ Namespace Services
                 SyncLock "TSActType"
                     InstantiateSystemAdminOPProxyService()
                     Dim datasetTranslator As New EntityTranslators.TimeStudyActivityTypeReadOnlyDatasetTranslator
-                    Dim tranlator As New EntityTranslators.TimeStudyActivityTypeReadOnlyTranslator
+                    Dim listTranslator As New EntityTranslators.TimeStudyActivityTypeReadOnlyTranslator
                     _translatorService.RegisterEntityTranslator(datasetTranslator)
-                    _translatorService.RegisterEntityTranslator(tranlator)
+                    _translatorService.RegisterEntityTranslator(listTranslator)
                     dataEntity = _translatorService.Translate(Of OperationController.Interface.BusinessEntities.cTimeStudyActivityTypeReadOnlyDatasetEntity)(_systemAdminOperationProxyService.GetTimeStudyActivityTypeReadOnly())
                     '' We should badly come up with a way to ensure all locally used translators are removed before their scope is dead. 
                     ''This must be a bug in the current managed entitytranlator service
                     _translatorService.RemoveEntityTranslator(datasetTranslator)
-                    _translatorService.RemoveEntityTranslator(tranlator)
+                    _translatorService.RemoveEntityTranslator(listTranslator)
 
                     Dim retryCount As Byte = 0
                     Dim retry As Boolean = True
