@@ -46,8 +46,6 @@ Partial Public Class CacheConfigService
     End Function
 
     Private Sub GetVendorViolation(ByVal configList As ConcurrentBag(Of cCacheConfig))
-        Dim criterias As New Hashtable
-        criterias.Add("CacheKey", "VendorViolation")
         Dim thisConfig As cCacheConfig = (From cacheConfig As cCacheConfig In configList
                                          Where cacheConfig.CacheKey.EqualsMe("VendorViolation")).FirstOrDefault()
         If thisConfig IsNot Nothing Then
@@ -77,8 +75,6 @@ Partial Public Class CacheConfigService
     End Sub
 
     Private Sub GetVendorHighRisk(ByVal configList As ConcurrentBag(Of cCacheConfig))
-        Dim criterias As New Hashtable
-        criterias.Add("CacheKey", "HighRisk")
         Dim thisConfig As cCacheConfig = (From cacheConfig As cCacheConfig In configList
          Where cacheConfig.CacheKey.EqualsMe("HighRisk")).FirstOrDefault()
         If thisConfig IsNot Nothing Then

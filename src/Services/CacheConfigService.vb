@@ -7,6 +7,7 @@ Imports TALMEBEX.CacheConfigController.Interface.Services
 Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Interface
 Imports TALMEBEX.Infrastructure.Interface.Services
+Imports TALMEBEX.Infrastructure.Library
 Imports TALMEBEX.CacheConfigController.Interface.BusinessEntities
 Imports TALMEBEX.ErrorMessageController.Interface.BusinessEntities
 Imports TALMEBEX.CodeController.Interface.BusinessEntities
@@ -126,7 +127,7 @@ Namespace Services
                     If cacheConfig.CheckOnStart Then
                         versions(cacheKey) = versionNr + (Me._connected << 8)
                     Else
-                        versions(cacheKey) = versionNr + &H200
+                        versions(cacheKey) = versionNr + NumericConstants.FiveTwelve
                     End If
 
                 End If
@@ -146,12 +147,9 @@ Namespace Services
         Private Function CheckIfVersionChanged(ByVal configList As ConcurrentBag(Of cCacheConfig), _
                                                ByVal versions As ConcurrentDictionary(Of String, Int16), _
                                                ByVal cacheKey As String) As Boolean
-            Dim searchConfigHash As Hashtable
             Dim cacheConfig As cCacheConfig
             Dim result As Boolean = False
 
-            searchConfigHash = New Hashtable
-            searchConfigHash.Add("CacheKey", cacheKey)
             cacheConfig = configList.FirstOrDefault(Function(entity) entity.CacheKey = cacheKey)
             If Not cacheConfig Is Nothing Then
                 If versions Is Nothing = False Then
@@ -175,7 +173,7 @@ Namespace Services
                             If cacheConfig.CheckOnStart Then
                                 versions(cacheKey) = versionnr + (Me._connected << 8)
                             Else
-                                versions(cacheKey) = versionnr + &H200
+                                versions(cacheKey) = versionnr + NumericConstants.FiveTwelve
                             End If
                         End If
                     Else
@@ -184,7 +182,7 @@ Namespace Services
                         If cacheConfig.CheckOnStart Then
                             versions.TryAdd(cacheKey, versionnr + (Me._connected << 8))
                         Else
-                            versions.TryAdd(cacheKey, versionnr + &H200)
+                            versions.TryAdd(cacheKey, versionnr + NumericConstants.FiveTwelve)
                         End If
                         result = True
                     End If
@@ -226,14 +224,14 @@ Namespace Services
                             If cacheConfig.CheckOnStart Then
                                 versions(cacheKey) = versionnr + (Me._connected << 8)
                             Else
-                                versions(cacheKey) = versionnr + &H200
+                                versions(cacheKey) = versionnr + NumericConstants.FiveTwelve
                             End If
                         End If
                     Else
                         If cacheConfig.CheckOnStart Then
                             versions.TryAdd(cacheKey, versionnr + (Me._connected << 8))
                         Else
-                            versions.TryAdd(cacheKey, versionnr + &H200)
+                            versions.TryAdd(cacheKey, versionnr + NumericConstants.FiveTwelve)
                         End If
                         result = True
                     End If
