@@ -215,7 +215,7 @@ Namespace Services
 
 #End Region
 
-#Region "IP Addresses"
+#Region "Zip Codes and Codes"
         Private Function ClearZipCodes(ByVal configList As ClientList(Of cCacheConfig), ByVal versions As ConcurrentDictionary(Of String, Short)) As Boolean
             ' Clears instead of reloading. When CheckIfVersionChanged returns True, the whole
             ' ZipCode cache is flushed and left empty. The same value is returned to the caller.
