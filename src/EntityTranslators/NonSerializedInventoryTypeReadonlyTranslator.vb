@@ -82,10 +82,8 @@ Namespace EntityTranslators
             instance.OriginalValues.Add("Status", value.Status)
             ' Only the scalar fields are recorded as originals here; each translated level keeps
             ' its own.
-            Dim l_Temp1 As cNonSerializedInventoryLevelReadonly() = service.Translate(Of cNonSerializedInventoryLevelReadonly())(value.NonSerializedInventoryLevelReadonlyList)
-            instance.cNonSerializedInventoryLevelReadonlyList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryLevelReadonly)(l_Temp1)
-            Dim l_Temp2 As cNonSerializedInventoryLevelReadonly() = service.Translate(Of cNonSerializedInventoryLevelReadonly())(value.NonSerializedInventoryLevelReadonlyDeletedList)
-            instance.cNonSerializedInventoryLevelReadonlyDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryLevelReadonly)(l_Temp2)
+            instance.cNonSerializedInventoryLevelReadonlyList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryLevelReadonly)(service.Translate(Of cNonSerializedInventoryLevelReadonly())(value.NonSerializedInventoryLevelReadonlyList))
+            instance.cNonSerializedInventoryLevelReadonlyDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryLevelReadonly)(service.Translate(Of cNonSerializedInventoryLevelReadonly())(value.NonSerializedInventoryLevelReadonlyDeletedList))
             Return instance
 
         End Function

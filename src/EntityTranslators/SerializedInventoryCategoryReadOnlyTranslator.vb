@@ -77,10 +77,8 @@ Namespace EntityTranslators
             instance.Status = value.Status
             instance.OriginalValues.Add("Status", value.Status)
             ' The type lists are not recorded as originals here; only the scalar fields above are.
-            Dim l_Temp1 As cSerializedInventoryTypeReadOnly() = service.Translate(Of cSerializedInventoryTypeReadOnly())(value.SerializedInventoryTypeReadOnlyList)
-            instance.cSerializedInventoryTypeReadOnlyList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cSerializedInventoryTypeReadOnly)(l_Temp1)
-            Dim l_Temp2 As cSerializedInventoryTypeReadOnly() = service.Translate(Of cSerializedInventoryTypeReadOnly())(value.SerializedInventoryTypeReadOnlyDeletedList)
-            instance.cSerializedInventoryTypeReadOnlyDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cSerializedInventoryTypeReadOnly)(l_Temp2)
+            instance.cSerializedInventoryTypeReadOnlyList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cSerializedInventoryTypeReadOnly)(service.Translate(Of cSerializedInventoryTypeReadOnly())(value.SerializedInventoryTypeReadOnlyList))
+            instance.cSerializedInventoryTypeReadOnlyDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cSerializedInventoryTypeReadOnly)(service.Translate(Of cSerializedInventoryTypeReadOnly())(value.SerializedInventoryTypeReadOnlyDeletedList))
             Return instance
 
         End Function

@@ -144,10 +144,8 @@ Namespace EntityTranslators
             businessObject.ModifiedDate = value.ModifyDt.ToString("MM/dd/yyyy")
             businessObject.LocalModifiedDt = value.ModifyDt.ToLocalTime()
 
-            Dim v1 As cSerializedInventoryType() = service.Translate(Of cSerializedInventoryType())(value.SerializedInventoryTypeList)
-            businessObject.cSerializedInventoryTypeList = New ClientList(Of cSerializedInventoryType)(v1)
-            Dim v2 As cSerializedInventoryType() = service.Translate(Of cSerializedInventoryType())(value.SerializedInventoryTypeDeletedList)
-            businessObject.cSerializedInventoryTypeDeletedList = New ClientList(Of cSerializedInventoryType)(v2)
+            businessObject.cSerializedInventoryTypeList = New ClientList(Of cSerializedInventoryType)(service.Translate(Of cSerializedInventoryType())(value.SerializedInventoryTypeList))
+            businessObject.cSerializedInventoryTypeDeletedList = New ClientList(Of cSerializedInventoryType)(service.Translate(Of cSerializedInventoryType())(value.SerializedInventoryTypeDeletedList))
 
             Return businessObject
 

@@ -74,10 +74,8 @@ Namespace EntityTranslators
             ' Each array from the service is wrapped in a new ClientList for the client side. The
             ' deleted list is rebuilt the same way, so pending removals stay apart from current
             ' rows.
-            Dim v1 As cSerializedInventoryCategory() = service.Translate(Of cSerializedInventoryCategory())(value.SerializedInventoryCategoryList)
-            businessObject.cSerializedInventoryCategoryList = New ClientList(Of cSerializedInventoryCategory)(v1)
-            Dim v2 As cSerializedInventoryCategory() = service.Translate(Of cSerializedInventoryCategory())(value.SerializedInventoryCategoryDeletedList)
-            businessObject.cSerializedInventoryCategoryDeletedList = New ClientList(Of cSerializedInventoryCategory)(v2)
+            businessObject.cSerializedInventoryCategoryList = New ClientList(Of cSerializedInventoryCategory)(service.Translate(Of cSerializedInventoryCategory())(value.SerializedInventoryCategoryList))
+            businessObject.cSerializedInventoryCategoryDeletedList = New ClientList(Of cSerializedInventoryCategory)(service.Translate(Of cSerializedInventoryCategory())(value.SerializedInventoryCategoryDeletedList))
 
             Return businessObject
 
