@@ -32,9 +32,9 @@ Namespace EntityTranslators
         End Property
 
         Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cClaimErrorCodeReadonly) As TALMEBEX.Services.SystemAdministration.BusinessObjects.ClaimErrorCodeReadonly
-            Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.ClaimErrorCodeReadonly
+            Dim result As New TALMEBEX.Services.SystemAdministration.BusinessObjects.ClaimErrorCodeReadonly
 
-            With o
+            With result
                 ' The isNew and isChanged flags are passed on exactly as the client set them. This
                 ' method never works them out, and loading never sets them.
                 .isNew = value.isNew
@@ -50,14 +50,14 @@ Namespace EntityTranslators
                 .POSErrorIn = value.POSErrorIn
             End With
 
-            Return o
+            Return result
 
         End Function
 
         Protected Overrides Function ServiceToBusiness(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.ClaimErrorCodeReadonly) As cClaimErrorCodeReadonly
-            Dim o As New cClaimErrorCodeReadonly
+            Dim result As New cClaimErrorCodeReadonly
 
-            With o
+            With result
                 ' Cleared first so the snapshot holds only the values from this load.
                 .OriginalValues.Clear()
                 .ID = value.ID
@@ -82,7 +82,7 @@ Namespace EntityTranslators
                 .OriginalValues.Add("POSErrorIn", value.POSErrorIn)
             End With
 
-            Return o
+            Return result
 
         End Function
 
