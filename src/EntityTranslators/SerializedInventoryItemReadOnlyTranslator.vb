@@ -121,10 +121,8 @@ Namespace EntityTranslators
 
             ' Each history array from the service becomes a new ClientList. The deleted entries
             ' keep their own list.
-            Dim v1 As cSerializedInventoryItemHistoryReadOnly() = service.Translate(Of cSerializedInventoryItemHistoryReadOnly())(value.SerializedInventoryItemHistoryReadOnlyList)
-            businessObject.cSerializedInventoryItemHistoryReadOnlyList = New ClientList(Of cSerializedInventoryItemHistoryReadOnly)(v1)
-            Dim v2 As cSerializedInventoryItemHistoryReadOnly() = service.Translate(Of cSerializedInventoryItemHistoryReadOnly())(value.SerializedInventoryItemHistoryReadOnlyDeletedList)
-            businessObject.cSerializedInventoryItemHistoryReadOnlyDeletedList = New ClientList(Of cSerializedInventoryItemHistoryReadOnly)(v2)
+            businessObject.cSerializedInventoryItemHistoryReadOnlyList = New ClientList(Of cSerializedInventoryItemHistoryReadOnly)(service.Translate(Of cSerializedInventoryItemHistoryReadOnly())(value.SerializedInventoryItemHistoryReadOnlyList))
+            businessObject.cSerializedInventoryItemHistoryReadOnlyDeletedList = New ClientList(Of cSerializedInventoryItemHistoryReadOnly)(service.Translate(Of cSerializedInventoryItemHistoryReadOnly())(value.SerializedInventoryItemHistoryReadOnlyDeletedList))
 
             Return businessObject
 

@@ -95,10 +95,8 @@ Namespace EntityTranslators
 
             ' Items and deleted items are rebuilt as separate ClientList instances, so the client
             ' keeps pending removals apart from current rows.
-            Dim v1 As cSerializedInventoryItemReadOnly() = service.Translate(Of cSerializedInventoryItemReadOnly())(value.SerializedInventoryItemReadOnlyList)
-            businessObject.cSerializedInventoryItemReadOnlyList = New ClientList(Of cSerializedInventoryItemReadOnly)(v1)
-            Dim v2 As cSerializedInventoryItemReadOnly() = service.Translate(Of cSerializedInventoryItemReadOnly())(value.SerializedInventoryItemReadOnlyDeletedList)
-            businessObject.cSerializedInventoryItemReadOnlyDeletedList = New ClientList(Of cSerializedInventoryItemReadOnly)(v2)
+            businessObject.cSerializedInventoryItemReadOnlyList = New ClientList(Of cSerializedInventoryItemReadOnly)(service.Translate(Of cSerializedInventoryItemReadOnly())(value.SerializedInventoryItemReadOnlyList))
+            businessObject.cSerializedInventoryItemReadOnlyDeletedList = New ClientList(Of cSerializedInventoryItemReadOnly)(service.Translate(Of cSerializedInventoryItemReadOnly())(value.SerializedInventoryItemReadOnlyDeletedList))
 
             Return businessObject
 

@@ -70,25 +70,17 @@ Namespace EntityTranslators
 
             ' Each element is translated by whichever translator the service holds for
             ' cCompetencyType.
-            Dim parms1 As CompetencyType() = value.CompetencyTypeList
-            Dim result1 As cCompetencyType() = service.Translate(Of cCompetencyType())(parms1)
-            returnValue.cCompetencyTypeList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cCompetencyType)(result1)
+            returnValue.cCompetencyTypeList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cCompetencyType)(service.Translate(Of cCompetencyType())(value.CompetencyTypeList))
 
-            Dim parms2 As CompetencyType() = value.CompetencyTypeDeletedList
-            Dim result2 As cCompetencyType() = service.Translate(Of cCompetencyType())(parms2)
-            returnValue.cCompetencyTypeDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cCompetencyType)(result2)
+            returnValue.cCompetencyTypeDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cCompetencyType)(service.Translate(Of cCompetencyType())(value.CompetencyTypeDeletedList))
 
             ' Each element is translated by whichever translator the service holds for
             ' cTimeStudyActivityType.
-            Dim parms3 As TimeStudyActivityType() = value.TimeStudyActivityTypeList
-            Dim result3 As cTimeStudyActivityType() = service.Translate(Of cTimeStudyActivityType())(parms3)
-            returnValue.cTimeStudyActivityTypeList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyActivityType)(result3)
+            returnValue.cTimeStudyActivityTypeList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyActivityType)(service.Translate(Of cTimeStudyActivityType())(value.TimeStudyActivityTypeList))
 
             ' Deleted rows are rebuilt into their own list so they stay apart from the current
             ' rows.
-            Dim parms4 As TimeStudyActivityType() = value.TimeStudyActivityTypeDeletedList
-            Dim result4 As cTimeStudyActivityType() = service.Translate(Of cTimeStudyActivityType())(parms4)
-            returnValue.cTimeStudyActivityTypeDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyActivityType)(result4)
+            returnValue.cTimeStudyActivityTypeDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyActivityType)(service.Translate(Of cTimeStudyActivityType())(value.TimeStudyActivityTypeDeletedList))
 
             Return returnValue
         End Function

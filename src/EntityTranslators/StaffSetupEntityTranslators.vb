@@ -182,13 +182,9 @@ Namespace EntityTranslators
             ' the client.
             returnValue.cServiceMessages = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of String)(value.ServiceMessages)
 
-            Dim parms1 As SerializedInventoryCategoryReadOnly() = value.SerializedInventoryCategoryReadOnlyList
-            Dim result1 As cSerializedInventoryCategoryReadOnly() = service.Translate(Of cSerializedInventoryCategoryReadOnly())(parms1)
-            returnValue.cSerializedInventoryCategoryReadOnlyList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cSerializedInventoryCategoryReadOnly)(result1)
+            returnValue.cSerializedInventoryCategoryReadOnlyList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cSerializedInventoryCategoryReadOnly)(service.Translate(Of cSerializedInventoryCategoryReadOnly())(value.SerializedInventoryCategoryReadOnlyList))
 
-            Dim parms2 As SerializedInventoryCategoryReadOnly() = value.SerializedInventoryCategoryReadOnlyDeletedList
-            Dim result2 As cSerializedInventoryCategoryReadOnly() = service.Translate(Of cSerializedInventoryCategoryReadOnly())(parms2)
-            returnValue.cSerializedInventoryCategoryReadOnlyDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cSerializedInventoryCategoryReadOnly)(result2)
+            returnValue.cSerializedInventoryCategoryReadOnlyDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cSerializedInventoryCategoryReadOnly)(service.Translate(Of cSerializedInventoryCategoryReadOnly())(value.SerializedInventoryCategoryReadOnlyDeletedList))
 
             Return returnValue
         End Function

@@ -63,13 +63,9 @@ Namespace EntityTranslators
 
             Dim returnValue As New cTimeStudyActivityTypeReadOnlyDatasetEntity
 
-            Dim parms1 As TimeStudyActivityTypeReadOnly() = value.TimeStudyActivityTypeReadOnlyList
-            Dim result1 As cTimeStudyActivityTypeReadOnly() = service.Translate(Of cTimeStudyActivityTypeReadOnly())(parms1)
-            returnValue.cTimeStudyActivityTypeReadOnlyList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyActivityTypeReadOnly)(result1)
+            returnValue.cTimeStudyActivityTypeReadOnlyList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyActivityTypeReadOnly)(service.Translate(Of cTimeStudyActivityTypeReadOnly())(value.TimeStudyActivityTypeReadOnlyList))
 
-            Dim parms2 As TimeStudyActivityTypeReadOnly() = value.TimeStudyActivityTypeReadOnlyDeletedList
-            Dim result2 As cTimeStudyActivityTypeReadOnly() = service.Translate(Of cTimeStudyActivityTypeReadOnly())(parms2)
-            returnValue.cTimeStudyActivityTypeReadOnlyDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyActivityTypeReadOnly)(result2)
+            returnValue.cTimeStudyActivityTypeReadOnlyDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyActivityTypeReadOnly)(service.Translate(Of cTimeStudyActivityTypeReadOnly())(value.TimeStudyActivityTypeReadOnlyDeletedList))
 
             Return returnValue
         End Function

@@ -65,13 +65,9 @@ Namespace EntityTranslators
 
             ' The current and deleted lists are translated separately so removed rows stay apart
             ' from current ones.
-            Dim parms1 As TimeStudyReadOnly() = value.TimeStudyReadOnlyList
-            Dim result1 As cTimeStudyReadOnly() = service.Translate(Of cTimeStudyReadOnly())(parms1)
-            returnValue.cTimeStudyReadOnlyList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyReadOnly)(result1)
+            returnValue.cTimeStudyReadOnlyList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyReadOnly)(service.Translate(Of cTimeStudyReadOnly())(value.TimeStudyReadOnlyList))
 
-            Dim parms2 As TimeStudyReadOnly() = value.TimeStudyReadOnlyDeletedList
-            Dim result2 As cTimeStudyReadOnly() = service.Translate(Of cTimeStudyReadOnly())(parms2)
-            returnValue.cTimeStudyReadOnlyDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyReadOnly)(result2)
+            returnValue.cTimeStudyReadOnlyDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cTimeStudyReadOnly)(service.Translate(Of cTimeStudyReadOnly())(value.TimeStudyReadOnlyDeletedList))
 
             Return returnValue
         End Function
