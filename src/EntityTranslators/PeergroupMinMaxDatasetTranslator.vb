@@ -37,10 +37,9 @@ Namespace EntityTranslators
 
             With o
                 .SessionID = Nothing
-                ' DirectCast needs each client list to be a List(Of cVendorPeerGroupCalcRange). A
-                ' Nothing list throws at ToArray, so both lists must exist, even when empty.
-                .VendorPeerGroupCalcRangeList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange())(DirectCast(value.cVendorPeerGroupCalcRangeList, List(Of cVendorPeerGroupCalcRange)).ToArray)
-                .VendorPeerGroupCalcRangeDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange())(DirectCast(value.cVendorPeerGroupCalcRangeDeletedList, List(Of cVendorPeerGroupCalcRange)).ToArray)
+                ' A Nothing list throws at ToArray, so both lists must exist, even when empty.
+                .VendorPeerGroupCalcRangeList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange())(value.cVendorPeerGroupCalcRangeList.ToArray)
+                .VendorPeerGroupCalcRangeDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange())(value.cVendorPeerGroupCalcRangeDeletedList.ToArray)
             End With
 
             Return o

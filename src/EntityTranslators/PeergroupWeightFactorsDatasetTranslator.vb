@@ -37,13 +37,12 @@ Namespace EntityTranslators
 
             With o
                 .SessionID = Nothing
-                ' All four DirectCasts need a List of the matching element type. If any one list
-                ' is Nothing, ToArray throws and the whole translation stops. Send empty lists
-                ' rather than Nothing.
-                .VendorPeerGroupGeographyList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupGeography())(DirectCast(value.cVendorPeerGroupGeographyList, List(Of cVendorPeerGroupGeography)).ToArray)
-                .VendorPeerGroupGeographyDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupGeography())(DirectCast(value.cVendorPeerGroupGeographyDeletedList, List(Of cVendorPeerGroupGeography)).ToArray)
-                .VendorPeerGroupWeightList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupWeight())(DirectCast(value.cVendorPeerGroupWeightList, List(Of cVendorPeerGroupWeight)).ToArray)
-                .VendorPeerGroupWeightDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupWeight())(DirectCast(value.cVendorPeerGroupWeightDeletedList, List(Of cVendorPeerGroupWeight)).ToArray)
+                ' If any one of the four lists is Nothing, ToArray throws and the whole
+                ' translation stops. Send empty lists rather than Nothing.
+                .VendorPeerGroupGeographyList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupGeography())(value.cVendorPeerGroupGeographyList.ToArray)
+                .VendorPeerGroupGeographyDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupGeography())(value.cVendorPeerGroupGeographyDeletedList.ToArray)
+                .VendorPeerGroupWeightList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupWeight())(value.cVendorPeerGroupWeightList.ToArray)
+                .VendorPeerGroupWeightDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupWeight())(value.cVendorPeerGroupWeightDeletedList.ToArray)
             End With
 
             Return o

@@ -57,7 +57,7 @@ Public Class ProcessingStandardCategoryTranslator
 
       Dim target As New ProcessingStandardCategory
 
-      With CType(target, ProcessingStandardCategory)
+      With target
 
          .isNew = value.isNew
          .isChanged = value.isChanged
@@ -123,7 +123,7 @@ Public Class ProcessingStandardCategoryTranslator
 
       Dim target As New cProcessingStandardCategory
 
-      With CType(target, cProcessingStandardCategory)
+      With target
 
          ' OriginalValues is emptied first so that it holds only this record's snapshot, with one
          ' entry per property name.

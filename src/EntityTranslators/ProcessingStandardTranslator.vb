@@ -53,7 +53,7 @@ Public Class ProcessingStandardTranslator
 
       Dim target As New ProcessingStandard
 
-      With CType(target, ProcessingStandard)
+      With target
 
          .isNew = value.isNew
          .isChanged = value.isChanged
@@ -153,10 +153,9 @@ Public Class ProcessingStandardTranslator
 
          End If
 
-         ' The category lists must be List(Of cProcessingStandardCategory), otherwise CType
-         ' throws. A Nothing list throws NullReferenceException at ToArray.
-         .ProcessingStandardCategoryList = service.Translate(Of ProcessingStandardCategory())(CType(value.cProcessingStandardCategoryList, List(Of cProcessingStandardCategory)).ToArray())
-         .ProcessingStandardCategoryDeletedList = service.Translate(Of ProcessingStandardCategory())(CType(value.cProcessingStandardCategoryDeletedList, List(Of cProcessingStandardCategory)).ToArray())
+         ' A Nothing category list throws NullReferenceException at ToArray.
+         .ProcessingStandardCategoryList = service.Translate(Of ProcessingStandardCategory())(value.cProcessingStandardCategoryList.ToArray())
+         .ProcessingStandardCategoryDeletedList = service.Translate(Of ProcessingStandardCategory())(value.cProcessingStandardCategoryDeletedList.ToArray())
 
       End With
 
@@ -169,7 +168,7 @@ Public Class ProcessingStandardTranslator
 
       Dim target As New cProcessingStandard
 
-      With CType(target, cProcessingStandard)
+      With target
 
          .OriginalValues.Clear()
 

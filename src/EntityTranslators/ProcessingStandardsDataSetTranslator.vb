@@ -46,13 +46,11 @@ Public Class ProcessingStandardsDataSetTranslator
    Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, _
                                                   ByVal value As cProcessingStandardsDataSetEntity) As ProcessingStandardsDataSetEntity
 
-      ' Each client list is cast to List(Of cProcessingStandard) before ToArray. Any other list
-      ' type throws InvalidCastException, and a Nothing list throws NullReferenceException at
-      ' ToArray.
+      ' A Nothing client list throws NullReferenceException at ToArray.
       Dim dse As ProcessingStandardsDataSetEntity = New ProcessingStandardsDataSetEntity With { _
                                                                             .SessionID = Me.SessionID, _
-                                                                            .ProcessingStandardList = service.Translate(Of ProcessingStandard())(CType(value.cProcessingStandardList, List(Of cProcessingStandard)).ToArray()), _
-                                                                            .ProcessingStandardDeletedList = service.Translate(Of ProcessingStandard())(CType(value.cProcessingStandardDeletedList, List(Of cProcessingStandard)).ToArray()) _
+                                                                            .ProcessingStandardList = service.Translate(Of ProcessingStandard())(value.cProcessingStandardList.ToArray()), _
+                                                                            .ProcessingStandardDeletedList = service.Translate(Of ProcessingStandard())(value.cProcessingStandardDeletedList.ToArray()) _
                                                                             }
 
       Return dse

@@ -46,12 +46,11 @@ Public Class ProfileFallbackReadOnlyDatasetTranslator
    Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, _
                                                   ByVal value As cProfileFallbackReadOnlyDatasetEntity) As ProfileFallbackReadOnlyDatasetEntity
 
-      ' Both client lists must be List(Of cProfileFallbackReadOnly), otherwise CType throws
-      ' InvalidCastException. A Nothing list throws NullReferenceException at ToArray.
+      ' A Nothing client list throws NullReferenceException at ToArray.
       Dim dse As ProfileFallbackReadOnlyDatasetEntity = New ProfileFallbackReadOnlyDatasetEntity With { _
                                                                             .SessionID = Me.SessionID, _
-                                                                            .ProfileFallbackReadOnlyList = service.Translate(Of ProfileFallbackReadOnly())(CType(value.cProfileFallbackReadOnlyList, List(Of cProfileFallbackReadOnly)).ToArray()), _
-                                                                            .ProfileFallbackReadOnlyDeletedList = service.Translate(Of ProfileFallbackReadOnly())(CType(value.cProfileFallbackReadOnlyDeletedList, List(Of cProfileFallbackReadOnly)).ToArray()) _
+                                                                            .ProfileFallbackReadOnlyList = service.Translate(Of ProfileFallbackReadOnly())(value.cProfileFallbackReadOnlyList.ToArray()), _
+                                                                            .ProfileFallbackReadOnlyDeletedList = service.Translate(Of ProfileFallbackReadOnly())(value.cProfileFallbackReadOnlyDeletedList.ToArray()) _
                                                                             }
 
       Return dse

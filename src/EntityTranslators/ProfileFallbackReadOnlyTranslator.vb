@@ -56,7 +56,7 @@ Public Class ProfileFallbackReadOnlyTranslator
 
       Dim target As New ProfileFallbackReadOnly
 
-      With CType(target, ProfileFallbackReadOnly)
+      With target
 
          ' Only the flags and the rule fields are copied, and nothing is stamped on the way out.
          .isNew = value.isNew
@@ -79,7 +79,7 @@ Public Class ProfileFallbackReadOnlyTranslator
 
       Dim target As New cProfileFallbackReadOnly
 
-      With CType(target, cProfileFallbackReadOnly)
+      With target
 
          ' The baseline is rebuilt from scratch, with each property name added once holding the
          ' value as received.
