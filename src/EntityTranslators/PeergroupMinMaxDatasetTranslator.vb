@@ -33,23 +33,23 @@ Namespace EntityTranslators
         End Property
 
         Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cPeergroupMinMaxDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupMinMaxDatasetEntity
-            Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupMinMaxDatasetEntity
+            Dim result As New TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupMinMaxDatasetEntity
 
-            With o
+            With result
                 .SessionID = Nothing
                 ' A Nothing list throws at ToArray, so both lists must exist, even when empty.
                 .VendorPeerGroupCalcRangeList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange())(value.cVendorPeerGroupCalcRangeList.ToArray)
                 .VendorPeerGroupCalcRangeDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange())(value.cVendorPeerGroupCalcRangeDeletedList.ToArray)
             End With
 
-            Return o
+            Return result
 
         End Function
 
         Protected Overrides Function ServiceToBusiness(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupMinMaxDatasetEntity) As cPeergroupMinMaxDatasetEntity
-            Dim o As New cPeergroupMinMaxDatasetEntity
+            Dim result As New cPeergroupMinMaxDatasetEntity
 
-            With o
+            With result
                 ' Unlike the institution dataset, this load copies no service messages. Only the
                 ' two range lists are filled.
                 Dim cVendorPeerGroupCalcRangeListArray() As TALMEBEX.VendorManagementController.Interface.BusinessEntities.cVendorPeerGroupCalcRange = service.Translate(Of TALMEBEX.VendorManagementController.Interface.BusinessEntities.cVendorPeerGroupCalcRange())(value.VendorPeerGroupCalcRangeList)
@@ -58,7 +58,7 @@ Namespace EntityTranslators
                 .cVendorPeerGroupCalcRangeDeletedList = New ClientList(Of cVendorPeerGroupCalcRange)(cVendorPeerGroupCalcRangeDeletedListArray)
             End With
 
-            Return o
+            Return result
 
         End Function
 

@@ -33,9 +33,9 @@ Namespace EntityTranslators
         End Property
 
         Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cPeergroupWeightFactorsDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupWeightFactorsDatasetEntity
-            Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupWeightFactorsDatasetEntity
+            Dim result As New TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupWeightFactorsDatasetEntity
 
-            With o
+            With result
                 .SessionID = Nothing
                 ' If any one of the four lists is Nothing, ToArray throws and the whole
                 ' translation stops. Send empty lists rather than Nothing.
@@ -45,14 +45,14 @@ Namespace EntityTranslators
                 .VendorPeerGroupWeightDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupWeight())(value.cVendorPeerGroupWeightDeletedList.ToArray)
             End With
 
-            Return o
+            Return result
 
         End Function
 
         Protected Overrides Function ServiceToBusiness(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.PeergroupWeightFactorsDatasetEntity) As cPeergroupWeightFactorsDatasetEntity
-            Dim o As New cPeergroupWeightFactorsDatasetEntity
+            Dim result As New cPeergroupWeightFactorsDatasetEntity
 
-            With o
+            With result
                 ' The four arrays are translated one after another, and this code does not link
                 ' geography and weight records. No service messages are copied on load.
                 Dim VendorPeerGroupGeographyListArray() As TALMEBEX.VendorManagementController.Interface.BusinessEntities.cVendorPeerGroupGeography = service.Translate(Of TALMEBEX.VendorManagementController.Interface.BusinessEntities.cVendorPeerGroupGeography())(value.VendorPeerGroupGeographyList)
@@ -65,7 +65,7 @@ Namespace EntityTranslators
                 .cVendorPeerGroupWeightDeletedList = New ClientList(Of cVendorPeerGroupWeight)(cVendorPeerGroupWeightDeletedListArray)
             End With
 
-            Return o
+            Return result
 
         End Function
 

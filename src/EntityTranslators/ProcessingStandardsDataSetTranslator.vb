@@ -47,13 +47,11 @@ Public Class ProcessingStandardsDataSetTranslator
                                                   ByVal value As cProcessingStandardsDataSetEntity) As ProcessingStandardsDataSetEntity
 
       ' A Nothing client list throws NullReferenceException at ToArray.
-      Dim dse As ProcessingStandardsDataSetEntity = New ProcessingStandardsDataSetEntity With { _
+      Return New ProcessingStandardsDataSetEntity With { _
                                                                             .SessionID = Me.SessionID, _
                                                                             .ProcessingStandardList = service.Translate(Of ProcessingStandard())(value.cProcessingStandardList.ToArray()), _
                                                                             .ProcessingStandardDeletedList = service.Translate(Of ProcessingStandard())(value.cProcessingStandardDeletedList.ToArray()) _
                                                                             }
-
-      Return dse
 
    End Function
 
@@ -61,17 +59,17 @@ Public Class ProcessingStandardsDataSetTranslator
                                                   ByVal value As ProcessingStandardsDataSetEntity) As cProcessingStandardsDataSetEntity
 
       ' Service messages are wrapped in a ClientList for the client.
-      Dim dse As cProcessingStandardsDataSetEntity = New cProcessingStandardsDataSetEntity With {.cServiceMessages = New ClientList(Of String)(value.ServiceMessages)}
+      Dim result As cProcessingStandardsDataSetEntity = New cProcessingStandardsDataSetEntity With {.cServiceMessages = New ClientList(Of String)(value.ServiceMessages)}
 
       Dim cProcessingStandardList As cProcessingStandard() = service.Translate(Of cProcessingStandard())(value.ProcessingStandardList)
-      dse.cProcessingStandardList = New ClientList(Of cProcessingStandard)(cProcessingStandardList)
+      result.cProcessingStandardList = New ClientList(Of cProcessingStandard)(cProcessingStandardList)
 
       ' The deleted standards are translated on their own, so they stay apart from the live list
       ' on the client side as well.
       Dim cProcessingStandardDeletedList As cProcessingStandard() = service.Translate(Of cProcessingStandard())(value.ProcessingStandardDeletedList)
-      dse.cProcessingStandardDeletedList = New ClientList(Of cProcessingStandard)(cProcessingStandardDeletedList)
+      result.cProcessingStandardDeletedList = New ClientList(Of cProcessingStandard)(cProcessingStandardDeletedList)
 
-      Return dse
+      Return result
 
    End Function
 

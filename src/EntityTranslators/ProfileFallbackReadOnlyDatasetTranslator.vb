@@ -47,13 +47,11 @@ Public Class ProfileFallbackReadOnlyDatasetTranslator
                                                   ByVal value As cProfileFallbackReadOnlyDatasetEntity) As ProfileFallbackReadOnlyDatasetEntity
 
       ' A Nothing client list throws NullReferenceException at ToArray.
-      Dim dse As ProfileFallbackReadOnlyDatasetEntity = New ProfileFallbackReadOnlyDatasetEntity With { _
+      Return New ProfileFallbackReadOnlyDatasetEntity With { _
                                                                             .SessionID = Me.SessionID, _
                                                                             .ProfileFallbackReadOnlyList = service.Translate(Of ProfileFallbackReadOnly())(value.cProfileFallbackReadOnlyList.ToArray()), _
                                                                             .ProfileFallbackReadOnlyDeletedList = service.Translate(Of ProfileFallbackReadOnly())(value.cProfileFallbackReadOnlyDeletedList.ToArray()) _
                                                                             }
-
-      Return dse
 
    End Function
 
@@ -61,17 +59,17 @@ Public Class ProfileFallbackReadOnlyDatasetTranslator
                                                   ByVal value As ProfileFallbackReadOnlyDatasetEntity) As cProfileFallbackReadOnlyDatasetEntity
 
       ' Service messages are wrapped in a ClientList for the client.
-      Dim dse As cProfileFallbackReadOnlyDatasetEntity = New cProfileFallbackReadOnlyDatasetEntity With {.cServiceMessages = New ClientList(Of String)(value.ServiceMessages)}
+      Dim result As cProfileFallbackReadOnlyDatasetEntity = New cProfileFallbackReadOnlyDatasetEntity With {.cServiceMessages = New ClientList(Of String)(value.ServiceMessages)}
 
       Dim cProfileFallbackReadOnlyList As cProfileFallbackReadOnly() = service.Translate(Of cProfileFallbackReadOnly())(value.ProfileFallbackReadOnlyList)
-      dse.cProfileFallbackReadOnlyList = New ClientList(Of cProfileFallbackReadOnly)(cProfileFallbackReadOnlyList)
+      result.cProfileFallbackReadOnlyList = New ClientList(Of cProfileFallbackReadOnly)(cProfileFallbackReadOnlyList)
 
       ' The deleted entries are translated on their own, so the client keeps them apart from the
       ' live list.
       Dim cProfileFallbackReadOnlyDeletedList As cProfileFallbackReadOnly() = service.Translate(Of cProfileFallbackReadOnly())(value.ProfileFallbackReadOnlyDeletedList)
-      dse.cProfileFallbackReadOnlyDeletedList = New ClientList(Of cProfileFallbackReadOnly)(cProfileFallbackReadOnlyDeletedList)
+      result.cProfileFallbackReadOnlyDeletedList = New ClientList(Of cProfileFallbackReadOnly)(cProfileFallbackReadOnlyDeletedList)
 
-      Return dse
+      Return result
 
    End Function
 
