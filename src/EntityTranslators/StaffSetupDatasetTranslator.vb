@@ -49,13 +49,13 @@ Namespace EntityTranslators
 
 
             Dim returnValue As New StaffSetupDatasetEntity
-            returnValue.SessionID = CType(Nothing, System.Guid) 'value.empty this might require more logic if defaults are not set from client
+            returnValue.SessionID = Nothing 'value.empty this might require more logic if defaults are not set from client
             ' Every client list must be set, because ToArray on a Nothing list throws
             ' NullReferenceException.
-            returnValue.CompetencyTypeList = service.Translate(Of CompetencyType())(CType(value.cCompetencyTypeList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cCompetencyType)).ToArray()) 'Translations by ------ Translator
-            returnValue.CompetencyTypeDeletedList = service.Translate(Of CompetencyType())(CType(value.cCompetencyTypeDeletedList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cCompetencyType)).ToArray()) 'Translations by ------ Translator
-            returnValue.TimeStudyActivityTypeList = service.Translate(Of TimeStudyActivityType())(CType(value.cTimeStudyActivityTypeList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cTimeStudyActivityType)).ToArray()) 'Translations by ------ Translator
-            returnValue.TimeStudyActivityTypeDeletedList = service.Translate(Of TimeStudyActivityType())(CType(value.cTimeStudyActivityTypeDeletedList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cTimeStudyActivityType)).ToArray()) 'Translations by ------ Translator
+            returnValue.CompetencyTypeList = service.Translate(Of CompetencyType())(value.cCompetencyTypeList.ToArray()) 'Translations by ------ Translator
+            returnValue.CompetencyTypeDeletedList = service.Translate(Of CompetencyType())(value.cCompetencyTypeDeletedList.ToArray()) 'Translations by ------ Translator
+            returnValue.TimeStudyActivityTypeList = service.Translate(Of TimeStudyActivityType())(value.cTimeStudyActivityTypeList.ToArray()) 'Translations by ------ Translator
+            returnValue.TimeStudyActivityTypeDeletedList = service.Translate(Of TimeStudyActivityType())(value.cTimeStudyActivityTypeDeletedList.ToArray()) 'Translations by ------ Translator
 
             Return returnValue
         End Function

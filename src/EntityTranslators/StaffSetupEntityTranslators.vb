@@ -168,8 +168,8 @@ Namespace EntityTranslators
             returnValue.SessionID = Me.SessionID
             ' Both client lists must be set, because ToArray on a Nothing list throws
             ' NullReferenceException.
-            returnValue.SerializedInventoryCategoryReadOnlyList = service.Translate(Of SerializedInventoryCategoryReadOnly())(CType(value.cSerializedInventoryCategoryReadOnlyList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cSerializedInventoryCategoryReadOnly)).ToArray()) 'Translations by ------ Translator
-            returnValue.SerializedInventoryCategoryReadOnlyDeletedList = service.Translate(Of SerializedInventoryCategoryReadOnly())(CType(value.cSerializedInventoryCategoryReadOnlyDeletedList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cSerializedInventoryCategoryReadOnly)).ToArray()) 'Translations by ------ Translator
+            returnValue.SerializedInventoryCategoryReadOnlyList = service.Translate(Of SerializedInventoryCategoryReadOnly())(value.cSerializedInventoryCategoryReadOnlyList.ToArray()) 'Translations by ------ Translator
+            returnValue.SerializedInventoryCategoryReadOnlyDeletedList = service.Translate(Of SerializedInventoryCategoryReadOnly())(value.cSerializedInventoryCategoryReadOnlyDeletedList.ToArray()) 'Translations by ------ Translator
 
             Return returnValue
         End Function

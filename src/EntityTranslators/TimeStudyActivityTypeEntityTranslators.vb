@@ -49,8 +49,8 @@ Namespace EntityTranslators
 
             Dim returnValue As New TimeStudyActivityTypeReadOnlyDatasetEntity
             returnValue.SessionID = Me.SessionID
-            returnValue.TimeStudyActivityTypeReadOnlyList = service.Translate(Of TimeStudyActivityTypeReadOnly())(CType(value.cTimeStudyActivityTypeReadOnlyList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cTimeStudyActivityTypeReadOnly)).ToArray()) 'Translations by ------ Translator
-            returnValue.TimeStudyActivityTypeReadOnlyDeletedList = service.Translate(Of TimeStudyActivityTypeReadOnly())(CType(value.cTimeStudyActivityTypeReadOnlyDeletedList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cTimeStudyActivityTypeReadOnly)).ToArray()) 'Translations by ------ Translator
+            returnValue.TimeStudyActivityTypeReadOnlyList = service.Translate(Of TimeStudyActivityTypeReadOnly())(value.cTimeStudyActivityTypeReadOnlyList.ToArray()) 'Translations by ------ Translator
+            returnValue.TimeStudyActivityTypeReadOnlyDeletedList = service.Translate(Of TimeStudyActivityTypeReadOnly())(value.cTimeStudyActivityTypeReadOnlyDeletedList.ToArray()) 'Translations by ------ Translator
 
             Return returnValue
         End Function

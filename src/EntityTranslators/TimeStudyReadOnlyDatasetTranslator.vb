@@ -48,9 +48,9 @@ Namespace EntityTranslators
 
 
             Dim returnValue As New TimeStudyReadOnlyDatasetEntity
-            returnValue.SessionID = CType(Nothing, System.Guid) 'value.empty this might require more logic if defaults are not set from client
-            returnValue.TimeStudyReadOnlyList = service.Translate(Of TimeStudyReadOnly())(CType(value.cTimeStudyReadOnlyList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cTimeStudyReadOnly)).ToArray()) 'Translations by ------ Translator
-            returnValue.TimeStudyReadOnlyDeletedList = service.Translate(Of TimeStudyReadOnly())(CType(value.cTimeStudyReadOnlyDeletedList, Global.TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of Global.TALMEBEX.OperationController.Interface.BusinessEntities.cTimeStudyReadOnly)).ToArray()) 'Translations by ------ Translator
+            returnValue.SessionID = Nothing 'value.empty this might require more logic if defaults are not set from client
+            returnValue.TimeStudyReadOnlyList = service.Translate(Of TimeStudyReadOnly())(value.cTimeStudyReadOnlyList.ToArray()) 'Translations by ------ Translator
+            returnValue.TimeStudyReadOnlyDeletedList = service.Translate(Of TimeStudyReadOnly())(value.cTimeStudyReadOnlyDeletedList.ToArray()) 'Translations by ------ Translator
 
             Return returnValue
         End Function
