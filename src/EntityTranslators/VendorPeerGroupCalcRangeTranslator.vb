@@ -32,9 +32,9 @@ Namespace EntityTranslators
         End Property
 
         Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cVendorPeerGroupCalcRange) As TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange
-            Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange
+            Dim result As New TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange
 
-            With o
+            With result
                 .isNew = value.isNew
                 .isChanged = value.isChanged
                 .ID = value.ID
@@ -77,14 +77,14 @@ Namespace EntityTranslators
                 .Status = value.Status
             End With
 
-            Return o
+            Return result
 
         End Function
 
         Protected Overrides Function ServiceToBusiness(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.VendorPeerGroupCalcRange) As cVendorPeerGroupCalcRange
-            Dim o As New cVendorPeerGroupCalcRange
+            Dim result As New cVendorPeerGroupCalcRange
 
-            With o
+            With result
                 .OriginalValues.Clear()
                 .ID = value.ID
                 .OriginalValues.Add("ID", value.ID)
@@ -122,7 +122,7 @@ Namespace EntityTranslators
                 .OriginalValues.Add("Status", value.Status)
             End With
 
-            Return o
+            Return result
 
         End Function
 
