@@ -252,13 +252,13 @@ Public Class RiskDatasetTranslator
     Protected Overrides Function ServiceToBusiness(service As IEntityTranslatorService, value As RiskDatasetEntity) As cRiskDatasetEntity
         Dim result As New cRiskDatasetEntity
 
-        'Child Collection: ParticipantRiskCode (ParticipantRiskCodeSvcColl)
-        Dim childCollParticipantRiskCodeSvcColl As cParticipantRiskCode() = service.Translate(Of cParticipantRiskCode())(value.ParticipantRiskCodeList)
-        result.cParticipantRiskCodeList = New ClientList(Of cParticipantRiskCode)(childCollParticipantRiskCodeSvcColl)
+        'Child Collection: ParticipantRiskCode (ParticipantRiskCodeBusColl)
+        Dim childCollParticipantRiskCodeBusColl As cParticipantRiskCode() = service.Translate(Of cParticipantRiskCode())(value.ParticipantRiskCodeList)
+        result.cParticipantRiskCodeList = New ClientList(Of cParticipantRiskCode)(childCollParticipantRiskCodeBusColl)
 
-        'Child Collection: ParticipantRiskCodeDeleted (ParticipantRiskCodeSvcColl)
-        Dim childCollParticipantRiskCodeDeletedSvcColl As cParticipantRiskCode() = service.Translate(Of cParticipantRiskCode())(value.ParticipantRiskCodeDeletedList)
-        result.cParticipantRiskCodeDeletedList = New ClientList(Of cParticipantRiskCode)(childCollParticipantRiskCodeDeletedSvcColl)
+        'Child Collection: ParticipantRiskCodeDeleted (ParticipantRiskCodeBusColl)
+        Dim childCollParticipantRiskCodeDeletedBusColl As cParticipantRiskCode() = service.Translate(Of cParticipantRiskCode())(value.ParticipantRiskCodeDeletedList)
+        result.cParticipantRiskCodeDeletedList = New ClientList(Of cParticipantRiskCode)(childCollParticipantRiskCodeDeletedBusColl)
 
         Return result
     End Function
