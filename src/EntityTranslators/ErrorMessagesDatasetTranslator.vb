@@ -49,8 +49,8 @@ Namespace EntityTranslators
                                   .EntityException = value.EntityException
                              }
 
-            Dim nsToCL = service.Translate(Of cErrorMessage())(value.ErrorMessageList)
-            errDataSet.cErrorMessageList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cErrorMessage)(nsToCL)
+            Dim ErrorMessageListToCL = service.Translate(Of cErrorMessage())(value.ErrorMessageList)
+            errDataSet.cErrorMessageList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cErrorMessage)(ErrorMessageListToCL)
 
             Dim ErrorMessageListDeletedToCL = service.Translate(Of cErrorMessage())(value.ErrorMessageDeletedList)
             errDataSet.cErrorMessageDeletedList = New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cErrorMessage)(ErrorMessageListDeletedToCL)
