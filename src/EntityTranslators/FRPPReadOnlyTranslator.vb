@@ -41,16 +41,15 @@ Namespace EntityTranslators
         Private _users As Dictionary(Of Guid, String)
 
         ''' <summary>
-        ''' Copies the change-state flags and the fields onto a new service object. The cast
-        ''' requires value to derive from cWICBusinessObject, or CType throws InvalidCastException.
+        ''' Copies the change-state flags and the fields onto a new service object.
         ''' </summary>
         Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService,
                                                        ByVal value As cFRPPReadOnly) As FRPPReadOnly
             Dim entity As FRPPReadOnly
             entity = New FRPPReadOnly
 
-            entity.isNew = CType(value, cWICBusinessObject).isNew
-            entity.isChanged = CType(value, cWICBusinessObject).isChanged
+            entity.isNew = value.isNew
+            entity.isChanged = value.isChanged
 
 
             entity.ID = value.ID
@@ -69,20 +68,20 @@ Namespace EntityTranslators
 
             ' Cleared before recording so OriginalValues holds only what this service object
             ' supplied.
-            CType(entity, cWICBusinessObject).OriginalValues.Clear()
+            entity.OriginalValues.Clear()
 
             entity.ID = value.ID
             ' The key strings must match the property names, so rename both together.
-            CType(entity, cWICBusinessObject).OriginalValues.Add("ID", value.ID)
+            entity.OriginalValues.Add("ID", value.ID)
 
             entity.FDR_ID = value.FDR_ID
-            CType(entity, cWICBusinessObject).OriginalValues.Add("FDR_ID", value.FDR_ID)
+            entity.OriginalValues.Add("FDR_ID", value.FDR_ID)
 
             entity.PPro_ID = value.PPro_ID
-            CType(entity, cWICBusinessObject).OriginalValues.Add("PPro_ID", value.PPro_ID)
+            entity.OriginalValues.Add("PPro_ID", value.PPro_ID)
 
             entity.Status = value.Status
-            CType(entity, cWICBusinessObject).OriginalValues.Add("Status", value.Status)
+            entity.OriginalValues.Add("Status", value.Status)
 
 
             Return entity

@@ -45,10 +45,9 @@ Namespace EntityTranslators
             Dim entity As FRProdReadOnly
             entity = New FRProdReadOnly
 
-            ' isNew and isChanged come from the cWICBusinessObject base. If value does not derive
-            ' from it, CType throws InvalidCastException.
-            entity.isNew = CType(value, cWICBusinessObject).isNew
-            entity.isChanged = CType(value, cWICBusinessObject).isChanged
+            ' isNew and isChanged come from the cWICBusinessObject base.
+            entity.isNew = value.isNew
+            entity.isChanged = value.isChanged
 
 
             entity.ID = value.ID
@@ -66,20 +65,20 @@ Namespace EntityTranslators
             entity = New cFRProdReadOnly
 
             ' Starts the tracked originals empty so only the four fields read below are recorded.
-            CType(entity, cWICBusinessObject).OriginalValues.Clear()
+            entity.OriginalValues.Clear()
 
             entity.ID = value.ID
             ' Each key is the property name as a string and must stay in step with it.
-            CType(entity, cWICBusinessObject).OriginalValues.Add("ID", value.ID)
+            entity.OriginalValues.Add("ID", value.ID)
 
             entity.FDR_ID = value.FDR_ID
-            CType(entity, cWICBusinessObject).OriginalValues.Add("FDR_ID", value.FDR_ID)
+            entity.OriginalValues.Add("FDR_ID", value.FDR_ID)
 
             entity.Prod_ID = value.Prod_ID
-            CType(entity, cWICBusinessObject).OriginalValues.Add("Prod_ID", value.Prod_ID)
+            entity.OriginalValues.Add("Prod_ID", value.Prod_ID)
 
             entity.NutritionalEqNr = value.NutritionalEqNr
-            CType(entity, cWICBusinessObject).OriginalValues.Add("NutritionalEqNr", value.NutritionalEqNr)
+            entity.OriginalValues.Add("NutritionalEqNr", value.NutritionalEqNr)
 
 
             Return entity

@@ -45,10 +45,9 @@ Namespace EntityTranslators
             Dim entity As InvalidDetailProductReadOnly
             entity = New InvalidDetailProductReadOnly
 
-            ' The client's isNew and isChanged flags travel with the record. The cast throws
-            ' InvalidCastException when value is not a cWICBusinessObject.
-            entity.isNew = CType(value, cWICBusinessObject).isNew
-            entity.isChanged = CType(value, cWICBusinessObject).isChanged
+            ' The client's isNew and isChanged flags travel with the record.
+            entity.isNew = value.isNew
+            entity.isChanged = value.isChanged
 
 
             entity.ID = value.ID
@@ -64,14 +63,14 @@ Namespace EntityTranslators
             entity = New cInvalidDetailProductReadOnly
 
             ' Emptied first so the originals reflect exactly this service record.
-            CType(entity, cWICBusinessObject).OriginalValues.Clear()
+            entity.OriginalValues.Clear()
 
             entity.ID = value.ID
-            CType(entity, cWICBusinessObject).OriginalValues.Add("ID", value.ID)
+            entity.OriginalValues.Add("ID", value.ID)
 
             entity.UPCPLUNumber = value.UPCPLUNumber
             ' Key names equal the property names and must change with them.
-            CType(entity, cWICBusinessObject).OriginalValues.Add("UPCPLUNumber", value.UPCPLUNumber)
+            entity.OriginalValues.Add("UPCPLUNumber", value.UPCPLUNumber)
 
 
             Return entity

@@ -46,10 +46,9 @@ Namespace EntityTranslators
             Dim entity As MPContainerReadOnly
             entity = New MPContainerReadOnly
 
-            ' Carries the client's isNew and isChanged onto the service object. value must derive
-            ' from cWICBusinessObject, or CType throws InvalidCastException.
-            entity.isNew = CType(value, cWICBusinessObject).isNew
-            entity.isChanged = CType(value, cWICBusinessObject).isChanged
+            ' Carries the client's isNew and isChanged onto the service object.
+            entity.isNew = value.isNew
+            entity.isChanged = value.isChanged
 
 
             entity.ID = value.ID
@@ -72,33 +71,33 @@ Namespace EntityTranslators
 
             ' A fresh entity gets its originals cleared first, so only the eight fields below are
             ' recorded.
-            CType(entity, cWICBusinessObject).OriginalValues.Clear()
+            entity.OriginalValues.Clear()
 
             entity.ID = value.ID
             ' Keys are the property names as strings, so a renamed property needs its key renamed
             ' too.
-            CType(entity, cWICBusinessObject).OriginalValues.Add("ID", value.ID)
+            entity.OriginalValues.Add("ID", value.ID)
 
             entity.MRx_ID = value.MRx_ID
-            CType(entity, cWICBusinessObject).OriginalValues.Add("MRx_ID", value.MRx_ID)
+            entity.OriginalValues.Add("MRx_ID", value.MRx_ID)
 
             entity.PCon_ID = value.PCon_ID
-            CType(entity, cWICBusinessObject).OriginalValues.Add("PCon_ID", value.PCon_ID)
+            entity.OriginalValues.Add("PCon_ID", value.PCon_ID)
 
             entity.FullItemQt = value.FullItemQt
-            CType(entity, cWICBusinessObject).OriginalValues.Add("FullItemQt", value.FullItemQt)
+            entity.OriginalValues.Add("FullItemQt", value.FullItemQt)
 
             entity.Partial2ItemQt = value.Partial2ItemQt
-            CType(entity, cWICBusinessObject).OriginalValues.Add("Partial2ItemQt", value.Partial2ItemQt)
+            entity.OriginalValues.Add("Partial2ItemQt", value.Partial2ItemQt)
 
             entity.Partial1ItemQt = value.Partial1ItemQt
-            CType(entity, cWICBusinessObject).OriginalValues.Add("Partial1ItemQt", value.Partial1ItemQt)
+            entity.OriginalValues.Add("Partial1ItemQt", value.Partial1ItemQt)
 
             entity.OddEvenCd = value.OddEvenCd
-            CType(entity, cWICBusinessObject).OriginalValues.Add("OddEvenCd", value.OddEvenCd)
+            entity.OriginalValues.Add("OddEvenCd", value.OddEvenCd)
 
             entity.StartFINr = value.StartFINr
-            CType(entity, cWICBusinessObject).OriginalValues.Add("StartFINr", value.StartFINr)
+            entity.OriginalValues.Add("StartFINr", value.StartFINr)
 
 
             Return entity

@@ -45,10 +45,9 @@ Namespace EntityTranslators
             Dim entity As MRxPPReadOnly
             entity = New MRxPPReadOnly
 
-            ' The flags come from the cWICBusinessObject base. CType throws InvalidCastException
-            ' if value does not derive from it.
-            entity.isNew = CType(value, cWICBusinessObject).isNew
-            entity.isChanged = CType(value, cWICBusinessObject).isChanged
+            ' The flags come from the cWICBusinessObject base.
+            entity.isNew = value.isNew
+            entity.isChanged = value.isChanged
 
 
             entity.ID = value.ID
@@ -67,20 +66,20 @@ Namespace EntityTranslators
 
             ' Clearing first leaves OriginalValues holding only the four values read from this
             ' service record.
-            CType(entity, cWICBusinessObject).OriginalValues.Clear()
+            entity.OriginalValues.Clear()
 
             entity.ID = value.ID
             ' Every key must match its property name exactly.
-            CType(entity, cWICBusinessObject).OriginalValues.Add("ID", value.ID)
+            entity.OriginalValues.Add("ID", value.ID)
 
             entity.MRx_ID = value.MRx_ID
-            CType(entity, cWICBusinessObject).OriginalValues.Add("MRx_ID", value.MRx_ID)
+            entity.OriginalValues.Add("MRx_ID", value.MRx_ID)
 
             entity.PPro_ID = value.PPro_ID
-            CType(entity, cWICBusinessObject).OriginalValues.Add("PPro_ID", value.PPro_ID)
+            entity.OriginalValues.Add("PPro_ID", value.PPro_ID)
 
             entity.DefaultModelIn = value.DefaultModelIn
-            CType(entity, cWICBusinessObject).OriginalValues.Add("DefaultModelIn", value.DefaultModelIn)
+            entity.OriginalValues.Add("DefaultModelIn", value.DefaultModelIn)
 
 
             Return entity

@@ -45,8 +45,8 @@ Namespace EntityTranslators
             Dim entity As ModelForProfile
             entity = New ModelForProfile
 
-            entity.isNew = CType(value, cWICBusinessObject).isNew
-            entity.isChanged = CType(value, cWICBusinessObject).isChanged
+            entity.isNew = value.isNew
+            entity.isChanged = value.isChanged
 
 
             entity.Name = value.Name
@@ -89,40 +89,40 @@ Namespace EntityTranslators
             Dim entity As cModelForProfile
             entity = New cModelForProfile
 
-            CType(entity, cWICBusinessObject).OriginalValues.Clear()
+            entity.OriginalValues.Clear()
 
             entity.Name = value.Name
-            CType(entity, cWICBusinessObject).OriginalValues.Add("Name", value.Name)
+            entity.OriginalValues.Add("Name", value.Name)
 
             entity.FullChecksNr = value.FullChecksNr
-            CType(entity, cWICBusinessObject).OriginalValues.Add("FullChecksNr", value.FullChecksNr)
+            entity.OriginalValues.Add("FullChecksNr", value.FullChecksNr)
 
             entity.Partial2ChecksNr = value.Partial2ChecksNr
-            CType(entity, cWICBusinessObject).OriginalValues.Add("Partial2ChecksNr", value.Partial2ChecksNr)
+            entity.OriginalValues.Add("Partial2ChecksNr", value.Partial2ChecksNr)
 
             entity.Partial1ChecksNr = value.Partial1ChecksNr
-            CType(entity, cWICBusinessObject).OriginalValues.Add("Partial1ChecksNr", value.Partial1ChecksNr)
+            entity.OriginalValues.Add("Partial1ChecksNr", value.Partial1ChecksNr)
 
             entity.DisplaySeqNr = value.DisplaySeqNr
-            CType(entity, cWICBusinessObject).OriginalValues.Add("DisplaySeqNr", value.DisplaySeqNr)
+            entity.OriginalValues.Add("DisplaySeqNr", value.DisplaySeqNr)
 
             entity.DefaultModelIn = value.DefaultModelIn
-            CType(entity, cWICBusinessObject).OriginalValues.Add("DefaultModelIn", value.DefaultModelIn)
+            entity.OriginalValues.Add("DefaultModelIn", value.DefaultModelIn)
 
             entity.ProfileID = value.ProfileID
-            CType(entity, cWICBusinessObject).OriginalValues.Add("ProfileID", value.ProfileID)
+            entity.OriginalValues.Add("ProfileID", value.ProfileID)
 
             entity.ModelRxID = value.ModelRxID
-            CType(entity, cWICBusinessObject).OriginalValues.Add("ModelRxID", value.ModelRxID)
+            entity.OriginalValues.Add("ModelRxID", value.ModelRxID)
 
             entity.FullFormulaChecksNr = value.FullFormulaChecksNr
-            CType(entity, cWICBusinessObject).OriginalValues.Add("FullFormulaChecksNr", value.FullFormulaChecksNr)
+            entity.OriginalValues.Add("FullFormulaChecksNr", value.FullFormulaChecksNr)
 
             entity.Partial1FormulaChecksNr = value.Partial1FormulaChecksNr
-            CType(entity, cWICBusinessObject).OriginalValues.Add("Partial1FormulaChecksNr", value.Partial1FormulaChecksNr)
+            entity.OriginalValues.Add("Partial1FormulaChecksNr", value.Partial1FormulaChecksNr)
 
             entity.Partial2FormulaChecksNr = value.Partial2FormulaChecksNr
-            CType(entity, cWICBusinessObject).OriginalValues.Add("Partial2FormulaChecksNr", value.Partial2FormulaChecksNr)
+            entity.OriginalValues.Add("Partial2FormulaChecksNr", value.Partial2FormulaChecksNr)
 
             ' The client works with the local value. AsSaved keeps the service value unconverted
             ' for the comparison in BusinessToService.
@@ -131,12 +131,12 @@ Namespace EntityTranslators
             ' The date part is taken from the service value, not the local one.
             entity.EffectiveDtDate = value.EffectiveDt.Date
             ' The original recorded is the local value, the same form the user edits.
-            CType(entity, cWICBusinessObject).OriginalValues.Add("EffectiveDt", entity.EffectiveDt)
+            entity.OriginalValues.Add("EffectiveDt", entity.EffectiveDt)
 
             entity.EndDt = value.EndDt.ToLocalTime()
             entity.EndDtAsSaved = value.EndDt
             entity.EndDtDate = value.EndDt.Date
-            CType(entity, cWICBusinessObject).OriginalValues.Add("EndDt", entity.EndDt)
+            entity.OriginalValues.Add("EndDt", entity.EndDt)
 
             Dim foodInModelList As cFoodInModel()
             foodInModelList = service.Translate(Of cFoodInModel())(value.FoodInModelList)
