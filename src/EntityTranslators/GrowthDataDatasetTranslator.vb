@@ -38,11 +38,10 @@ Namespace EntityTranslators
                 ' The service entity's SessionID is always Guid.Empty here. The SessionID property
                 ' of this translator is not read.
                 .SessionID = Guid.Empty
-                ' DirectCast needs the client list to be a List(Of cGrowthData) at run time, or it
-                ' throws InvalidCastException. A list that is Nothing throws on ToArray. Deleted
-                ' rows travel in their own list, apart from the live rows.
-                .GrowthDataList = service.Translate(Of SysBO.GrowthData())(DirectCast(value.cGrowthDataList, List(Of SysCBO.cGrowthData)).ToArray())
-                .GrowthDataDeletedList = service.Translate(Of SysBO.GrowthData())(DirectCast(value.cGrowthDataDeletedList, List(Of SysCBO.cGrowthData)).ToArray())
+                ' A list that is Nothing throws on ToArray. Deleted rows travel in their own list,
+                ' apart from the live rows.
+                .GrowthDataList = service.Translate(Of SysBO.GrowthData())(value.cGrowthDataList.ToArray())
+                .GrowthDataDeletedList = service.Translate(Of SysBO.GrowthData())(value.cGrowthDataDeletedList.ToArray())
 
             End With
 

@@ -38,11 +38,9 @@ Namespace EntityTranslators
                 ' The service entity's SessionID is always Guid.Empty here. The SessionID property
                 ' of this translator is not read.
                 .SessionID = Guid.Empty
-                ' DirectCast needs the client list to be a List(Of cHotCardReasonReadOnly) at run
-                ' time, or it throws InvalidCastException. A list that is Nothing throws on
-                ' ToArray. Deleted reasons stay in their own list.
-                .HotCardReasonReadOnlyList = service.Translate(Of SysBO.HotCardReasonReadOnly())(DirectCast(value.cHotCardReasonReadOnlyList, List(Of SysCBO.cHotCardReasonReadOnly)).ToArray())
-                .HotCardReasonReadOnlyDeletedList = service.Translate(Of SysBO.HotCardReasonReadOnly())(DirectCast(value.cHotCardReasonReadOnlyDeletedList, List(Of SysCBO.cHotCardReasonReadOnly)).ToArray())
+                ' A list that is Nothing throws on ToArray. Deleted reasons stay in their own list.
+                .HotCardReasonReadOnlyList = service.Translate(Of SysBO.HotCardReasonReadOnly())(value.cHotCardReasonReadOnlyList.ToArray())
+                .HotCardReasonReadOnlyDeletedList = service.Translate(Of SysBO.HotCardReasonReadOnly())(value.cHotCardReasonReadOnlyDeletedList.ToArray())
 
             End With
 

@@ -41,11 +41,9 @@ Namespace EntityTranslators
                 ' of this translator is not read.
                 .SessionID = Guid.Empty
 
-                ' DirectCast needs the client list to be a List(Of cIncomeGuidelineRO) at run
-                ' time, or it throws InvalidCastException. A list that is Nothing throws on
-                ' ToArray.
-                .IncomeGuidelineROList = service.Translate(Of SysBO.IncomeGuidelineRO())(DirectCast(value.cIncomeGuidelineROList, List(Of SysCBO.cIncomeGuidelineRO)).ToArray())
-                .IncomeGuidelineRODeletedList = service.Translate(Of SysBO.IncomeGuidelineRO())(DirectCast(value.cIncomeGuidelineRODeletedList, List(Of SysCBO.cIncomeGuidelineRO)).ToArray())
+                ' A list that is Nothing throws on ToArray.
+                .IncomeGuidelineROList = service.Translate(Of SysBO.IncomeGuidelineRO())(value.cIncomeGuidelineROList.ToArray())
+                .IncomeGuidelineRODeletedList = service.Translate(Of SysBO.IncomeGuidelineRO())(value.cIncomeGuidelineRODeletedList.ToArray())
 
             End With
 

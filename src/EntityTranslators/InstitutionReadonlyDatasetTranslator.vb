@@ -37,12 +37,10 @@ Namespace EntityTranslators
 
             With o
                 .SessionID = Nothing
-                ' DirectCast needs the client list to be a List(Of cInstitutionReadonly). Any
-                ' other list type throws InvalidCastException, and a Nothing list throws
-                ' NullReferenceException at ToArray. Each list is translated as one array through
-                ' the service.
-                .InstitutionReadonlyList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly())(DirectCast(value.cInstitutionReadonlyList, List(Of cInstitutionReadonly)).ToArray)
-                .InstitutionReadonlyDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly())(DirectCast(value.cInstitutionReadonlyDeletedList, List(Of cInstitutionReadonly)).ToArray)
+                ' A Nothing list throws NullReferenceException at ToArray. Each list is translated
+                ' as one array through the service.
+                .InstitutionReadonlyList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly())(value.cInstitutionReadonlyList.ToArray)
+                .InstitutionReadonlyDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly())(value.cInstitutionReadonlyDeletedList.ToArray)
             End With
 
             Return o
