@@ -60,10 +60,8 @@ Namespace EntityTranslators
             Dim instance As New cNonSerializedInvReadOnlyDatasetEntity()
             ' The translated arrays are wrapped in ClientList so the business side gets the same
             ' list type it sends back out through ToArray.
-            Dim l_Temp1 As cNonSerializedInventoryCategoryReadonly() = service.Translate(Of cNonSerializedInventoryCategoryReadonly())(value.NonSerializedInventoryCategoryReadonlyList)
-            instance.cNonSerializedInventoryCategoryReadonlyList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryCategoryReadonly)(l_Temp1)
-            Dim l_Temp2 As cNonSerializedInventoryCategoryReadonly() = service.Translate(Of cNonSerializedInventoryCategoryReadonly())(value.NonSerializedInventoryCategoryReadonlyDeletedList)
-            instance.cNonSerializedInventoryCategoryReadonlyDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryCategoryReadonly)(l_Temp2)
+            instance.cNonSerializedInventoryCategoryReadonlyList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryCategoryReadonly)(service.Translate(Of cNonSerializedInventoryCategoryReadonly())(value.NonSerializedInventoryCategoryReadonlyList))
+            instance.cNonSerializedInventoryCategoryReadonlyDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryCategoryReadonly)(service.Translate(Of cNonSerializedInventoryCategoryReadonly())(value.NonSerializedInventoryCategoryReadonlyDeletedList))
             Return instance
 
         End Function

@@ -80,10 +80,8 @@ Namespace EntityTranslators
             instance.OriginalValues.Add("Status", value.Status)
             ' The type lists are not recorded as originals here; the type translator records each
             ' type's own values.
-            Dim l_Temp1 As cNonSerializedInventoryTypeReadonly() = service.Translate(Of cNonSerializedInventoryTypeReadonly())(value.NonSerializedInventoryTypeReadonlyList)
-            instance.cNonSerializedInventoryTypeReadonlyList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryTypeReadonly)(l_Temp1)
-            Dim l_Temp2 As cNonSerializedInventoryTypeReadonly() = service.Translate(Of cNonSerializedInventoryTypeReadonly())(value.NonSerializedInventoryTypeReadonlyDeletedList)
-            instance.cNonSerializedInventoryTypeReadonlyDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryTypeReadonly)(l_Temp2)
+            instance.cNonSerializedInventoryTypeReadonlyList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryTypeReadonly)(service.Translate(Of cNonSerializedInventoryTypeReadonly())(value.NonSerializedInventoryTypeReadonlyList))
+            instance.cNonSerializedInventoryTypeReadonlyDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cNonSerializedInventoryTypeReadonly)(service.Translate(Of cNonSerializedInventoryTypeReadonly())(value.NonSerializedInventoryTypeReadonlyDeletedList))
             Return instance
 
         End Function
