@@ -70,11 +70,11 @@ Public Class IncomeGuidelineROTranslator
             ' equals its local-time form, the saved value is returned with its original offset;
             ' any other value is sent as edited. Example: 00:00 +00:00, shown as 19:00 -05:00 on a
             ' client five hours behind UTC, goes back unchanged as 00:00 +00:00.
-            Dim chkrutcversion As DateTimeOffset = value.EffectiveDtAsSaved
+            Dim saved As DateTimeOffset = value.EffectiveDtAsSaved
 
-            chkrutcversion = chkrutcversion.ToLocalTime()
+            saved = saved.ToLocalTime()
 
-            If chkrutcversion.Equals(value.EffectiveDt) Then
+            If saved.Equals(value.EffectiveDt) Then
                 .EffectiveDt = value.EffectiveDtAsSaved
             Else
                 .EffectiveDt = value.EffectiveDt

@@ -33,9 +33,9 @@ Namespace EntityTranslators
         End Property
 
         Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cInstitutionReadonlyDatasetEntity) As TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity
-            Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity
+            Dim result As New TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity
 
-            With o
+            With result
                 .SessionID = Nothing
                 ' A Nothing list throws NullReferenceException at ToArray. Each list is translated
                 ' as one array through the service.
@@ -43,14 +43,14 @@ Namespace EntityTranslators
                 .InstitutionReadonlyDeletedList = service.Translate(Of TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly())(value.cInstitutionReadonlyDeletedList.ToArray)
             End With
 
-            Return o
+            Return result
 
         End Function
 
         Protected Overrides Function ServiceToBusiness(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonlyDatasetEntity) As cInstitutionReadonlyDatasetEntity
-            Dim o As New cInstitutionReadonlyDatasetEntity
+            Dim result As New cInstitutionReadonlyDatasetEntity
 
-            With o
+            With result
                 ' Service messages are copied only on load. Only this dataset translator copies
                 ' them; the peer-group dataset translators do not.
                 .cServiceMessages = New ClientList(Of String)(value.ServiceMessages)
@@ -62,7 +62,7 @@ Namespace EntityTranslators
                 .cInstitutionReadonlyDeletedList = New ClientList(Of cInstitutionReadonly)(cInstitutionReadonlyDeletedListArray)
             End With
 
-            Return o
+            Return result
 
         End Function
 

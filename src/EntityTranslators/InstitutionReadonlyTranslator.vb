@@ -32,9 +32,9 @@ Namespace EntityTranslators
         End Property
 
         Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cInstitutionReadonly) As TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly
-            Dim o As New TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly
+            Dim result As New TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly
 
-            With o
+            With result
                 ' The isNew and isChanged flags are sent as the client set them. Loading does not
                 ' set them.
                 .isNew = value.isNew
@@ -45,14 +45,14 @@ Namespace EntityTranslators
                 .Status = value.Status
             End With
 
-            Return o
+            Return result
 
         End Function
 
         Protected Overrides Function ServiceToBusiness(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As TALMEBEX.Services.SystemAdministration.BusinessObjects.InstitutionReadonly) As cInstitutionReadonly
-            Dim o As New cInstitutionReadonly
+            Dim result As New cInstitutionReadonly
 
-            With o
+            With result
                 ' Snapshot of the loaded values, keyed by property name, used to detect later
                 ' edits. Renaming a property means renaming its key.
                 .OriginalValues.Clear()
@@ -66,7 +66,7 @@ Namespace EntityTranslators
                 .OriginalValues.Add("Status", value.Status)
             End With
 
-            Return o
+            Return result
 
         End Function
 

@@ -39,38 +39,38 @@ Namespace EntityTranslators
         Protected Overrides Function BusinessToService(ByVal service As TALMEBEX.Infrastructure.Interface.Services.IEntityTranslatorService, ByVal value As cInterviewStarter) As InterviewStarter
             ' The isNew and isChanged flags are copied first because the timestamp rules below
             ' depend on them.
-            Dim dis As New InterviewStarter
-            dis.isNew = value.isNew
-            dis.isChanged = value.isChanged
-            dis.ID = value.ID
-            dis.PartTypeCd = value.PartTypeCd
-            dis.SectionCd = value.SectionCd
-            dis.StarterText = value.StarterText
+            Dim starter As New InterviewStarter
+            starter.isNew = value.isNew
+            starter.isChanged = value.isChanged
+            starter.ID = value.ID
+            starter.PartTypeCd = value.PartTypeCd
+            starter.SectionCd = value.SectionCd
+            starter.StarterText = value.StarterText
             If value.isNew Then
-                dis.InsertStfpID = value.InsertStfpID
+                starter.InsertStfpID = value.InsertStfpID
             Else
-                dis.InsertStfpID = value.InsertStfpID
+                starter.InsertStfpID = value.InsertStfpID
             End If
             ' New rows are stamped with the current UTC time. Existing rows keep their stored
             ' InsertDt, so editing a row never moves its original insert time.
             If value.isNew Then
-                dis.InsertDt = DateTime.UtcNow
+                starter.InsertDt = DateTime.UtcNow
             Else
-                dis.InsertDt = value.InsertDt
+                starter.InsertDt = value.InsertDt
             End If
             If value.isChanged Or value.isNew Then
-                dis.ModifyStfpID = value.ModifyStfpID
+                starter.ModifyStfpID = value.ModifyStfpID
             Else
-                dis.ModifyStfpID = value.ModifyStfpID
+                starter.ModifyStfpID = value.ModifyStfpID
             End If
             ' New or changed rows get a fresh UTC ModifyDt, while untouched rows keep the stored
             ' one. Or evaluates both flags, which is harmless for Booleans.
             If value.isChanged Or value.isNew Then
-                dis.ModifyDt = DateTime.UtcNow
+                starter.ModifyDt = DateTime.UtcNow
             Else
-                dis.ModifyDt = value.ModifyDt
+                starter.ModifyDt = value.ModifyDt
             End If
-            Return dis
+            Return starter
         End Function
 
         '** Converting InterviewStarter (Service Entity) to cInterviewStarter (Business Object) **
